@@ -1,0 +1,579 @@
+Option Strict Off
+Imports System.Threading
+Imports System.Reflection
+Imports RegawMOD.Android
+
+Partial Public Class Toolbox
+    Inherits Form
+
+#Region "Open Form"
+
+#Region "Sign Update"
+
+    Private Sub btnSignUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSignUpdate.Click
+        Dim updateDialog As New OpenFileDialog()
+        With updateDialog
+            .Title = "Choose update file"
+            .Filter = "Android update (*.zip)|*.zip"
+        End With
+
+        If updateDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+
+            StatusForm.Text = "Signing update..."
+            Dim NewTh As New Thread(AddressOf SignUpdate)
+            ' The worker is started before ShowDialog because ShowDialog does not return until the
+            ' status form is closed, and the SigningFinished handler is what closes it.
+            NewTh.Start(updateDialog.FileName)
+            StatusForm.ShowDialog(Me)
+
+        End If
+    End Sub
+
+    Public Sub SignUpdate(ByVal path As String)
+        UpdateStatus("Signing update...")
+        Signer.SignUpdateZip(path)
+        ' The chosen zip is deleted only after SignUpdateZip returns. If signing throws, the file
+        ' stays in place and SigningFinished is never raised.
+        FileIO.FileSystem.DeleteFile(path)
+        MessageBox.Show("Update signed successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        RaiseEvent SigningFinished()
+    End Sub
+
+    Private Sub Toolbox_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        ' This releases the AndroidLib controller when the window closes.
+        android.Dispose()
+    End Sub
+
+    Public Sub SignUpdate_SigningFinished() Handles Me.SigningFinished
+        If InvokeRequired Then
+            ' MethodInvoker fits here because the handler takes no parameters. The second call
+            ' takes the Else branch on the UI thread.
+            Invoke(New MethodInvoker(AddressOf SignUpdate_SigningFinished))
+        Else
+            UpdateTextBox("Update signed successfully!")
+            ' Closing the status form releases the ShowDialog call in btnSignUpdate_Click.
+            StatusForm.Close()
+        End If
+    End Sub
+
+#End Region
+
+    Public Sub UpdateStatus(ByVal strStatus As String)
+        If InvokeRequired Then
+            ' Invoke runs the update on the UI thread and waits for it. Exit Sub keeps the worker
+            ' thread from setting StatusForm.Status itself.
+            Invoke(New Action(Of String)(AddressOf UpdateStatus), strStatus)
+            Exit Sub
+        End If
+
+        StatusForm.Status = strStatus
+    End Sub
+
+#Region "Flash Kernel"
+
+    Private Sub btnFlashKernel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFlashKernel.Click
+        Dim typeDialog As New TwoOptionDialog
+        With typeDialog
+            .Option1 = "boot.img"
+            .Option2 = "zImage"
+            .Description = "Select a kernel image type:"
+        End With
+        Dim typeResult As DialogResult = typeDialog.ShowDialog(Me)
+
+        ' Yes means Option1 (boot.img) and No means Option2 (zImage). Any other result, such as
+        ' closing the dialog, does nothing.
+        Select Case typeResult
+            Case Windows.Forms.DialogResult.Yes
+                'boot image
+                Dim bootImgDialog As New OpenFileDialog()
+                With bootImgDialog
+                    .Title = "Choose kernel"
+                    ' This filter matches only files named exactly boot.img.
+                    .Filter = "Android boot images (boot.img)|boot.img"
+                End With
+                If bootImgDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                    Dim NewTh As New Thread(AddressOf FlashBootImg)
+                    NewTh.Start(bootImgDialog.FileName)
+                    StatusForm.Text = "Flashing boot image..."
+                    StatusForm.ShowDialog(Me)
+                End If
+            Case Windows.Forms.DialogResult.No
+                'zImage
+                Dim imgDialog As New OpenFileDialog()
+                With imgDialog
+                    .Title = "Choose kernel"
+                    ' This filter matches only files named exactly zImage.
+                    .Filter = "Android kernel images (zImage)|zImage"
+                End With
+                If imgDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                    Dim NewTh As New Thread(AddressOf FlashzImage)
+                    NewTh.Start(imgDialog.FileName)
+                    StatusForm.Text = "Flashing kernel image..."
+                    StatusForm.ShowDialog(Me)
+                End If
+        End Select
+    End Sub
+
+    Public Sub FlashBootImg(ByVal filePath As String)
+        ' This runs on a worker thread. Any exception becomes a failed KernelFlashed carrying its
+        ' message, and the handler closes the status form in both outcomes.
+        Try
+            'get command
+            Dim flashCommand As FastbootCommand = Fastboot.FormFastbootCommand("flash boot """ & filePath & """")
+            ' The file path above is wrapped in quotes so a path with spaces stays one fastboot
+            ' argument. These commands are only formed here; nothing runs until
+            ' ExecuteFastbootCommand.
+            Dim rebootCommand As FastbootCommand = Fastboot.FormFastbootCommand("reboot")
+            Dim wipeCommand As FastbootCommand = Fastboot.FormFastbootCommand("erase boot")
+            'check if device is connected
+            If My.Settings.WaitForDevice Then
+                UpdateStatus("Waiting for device... (press 'Esc' to quit)")
+                ' This loop keeps polling until at least one device is listed. The only other way
+                ' out is quitWait becoming True, which reports the operation as aborted.
+                While (android.ConnectedDevices.Count <= 0)
+                    If quitWait = True Then
+                        'operation aborted
+                        RaiseEvent KernelFlashed(False, "Operation was aborted by user.")
+                        Exit Sub
+                    End If
+                End While
+            Else
+                If Not android.ConnectedDevices.Count >= 1 Then
+                    'abort
+                    RaiseEvent KernelFlashed(False, "No device connected.")
+                    Exit Sub
+                End If
+            End If
+            'get connected device
+            strAndroidSerial = android.ConnectedDevices(0)
+            ' The serial comes from ConnectedDevices(0), so with several phones attached only the
+            ' first one listed is used.
+            device = android.GetConnectedDevice(strAndroidSerial)
+            'check if we are in fastboot
+            If device.State <> DeviceState.FASTBOOT Then
+                ' Any state other than FASTBOOT stops the operation here, before anything is
+                ' erased or written.
+                MessageBox.Show("Your device must be booted into Fastboot mode before flashing kernel.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                'abort
+                RaiseEvent KernelFlashed(False, "Device not in fastboot mode.")
+                Exit Sub
+            End If
+            'wipe boot
+            UpdateStatus("Wiping boot partition...")
+            ' The boot partition is erased before flashing. If the flash then throws, the
+            ' partition is left erased, and the failure is reported through the catch below.
+            Fastboot.ExecuteFastbootCommand(wipeCommand)
+            'flash image
+            UpdateStatus("Flashing boot image...")
+            Fastboot.ExecuteFastbootCommand(flashCommand)
+            'reboot
+            If My.Settings.RebootAfterFlash = True Then
+                UpdateStatus("Rebooting device...")
+                ' The reboot is sent only when the RebootAfterFlash setting is on; otherwise the
+                ' phone stays in fastboot.
+                Fastboot.ExecuteFastbootCommand(rebootCommand)
+            End If
+            'we're good
+            RaiseEvent KernelFlashed(True, "")
+        Catch ex As Exception
+            'error
+            RaiseEvent KernelFlashed(False, ex.Message)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' This follows the same flow as FlashBootImg, except that the partition is not erased before
+    ''' flashing.
+    ''' </summary>
+    Public Sub FlashzImage(ByVal filePath As String)
+        Try
+            'get command
+            Dim flashCommand As FastbootCommand = Fastboot.FormFastbootCommand("flash zimage """ & filePath & """")
+            Dim rebootCommand As FastbootCommand = Fastboot.FormFastbootCommand("reboot")
+            'check if device is connected
+            If My.Settings.WaitForDevice Then
+                UpdateStatus("Waiting for device... (press 'Esc' to quit)")
+                While (android.ConnectedDevices.Count <= 0)
+                    If quitWait = True Then
+                        'operation aborted
+                        RaiseEvent KernelFlashed(False, "Operation was aborted by user.")
+                        Exit Sub
+                    End If
+                End While
+            Else
+                If Not android.ConnectedDevices.Count >= 1 Then
+                    'abort
+                    RaiseEvent KernelFlashed(False, "No device connected.")
+                    Exit Sub
+                End If
+            End If
+            'get connected device
+            strAndroidSerial = android.ConnectedDevices(0)
+            device = android.GetConnectedDevice(strAndroidSerial)
+            'check if we are in fastboot
+            If device.State <> DeviceState.FASTBOOT Then
+                MessageBox.Show("Your device must be booted into Fastboot mode before flashing kernel.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                'abort
+                RaiseEvent KernelFlashed(False, "Device not in fastboot mode.")
+                Exit Sub
+            End If
+            'flash image
+            UpdateStatus("Flashing kernel image...")
+            Fastboot.ExecuteFastbootCommand(flashCommand)
+            'reboot
+            If My.Settings.RebootAfterFlash = True Then
+                UpdateStatus("Rebooting device...")
+                Fastboot.ExecuteFastbootCommand(rebootCommand)
+            End If
+            'we're good
+            RaiseEvent KernelFlashed(True, "")
+        Catch ex As Exception
+            'error
+            RaiseEvent KernelFlashed(False, ex.Message)
+        End Try
+    End Sub
+
+    Sub FlashKernel_KernelFlashed(ByVal successful As Boolean, ByVal message As String) Handles Me.KernelFlashed
+        If InvokeRequired Then
+            ' Events are raised on the worker thread, so Invoke re-runs this handler on the UI
+            ' thread. Invoke waits, so the worker stays blocked until the message box below is
+            ' dismissed.
+            Invoke(New Action(Of Boolean, String)(AddressOf FlashKernel_KernelFlashed), successful, message)
+            Exit Sub
+        End If
+
+        If successful = True Then
+            MessageBox.Show("Kernel flashed successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            ' Closing StatusForm ends the ShowDialog call in the click handler that started this
+            ' operation.
+            StatusForm.Close()
+            UpdateTextBox("Kernel flashed successfully!")
+        Else
+            MessageBox.Show("Kernel flashed unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("Kernel flashed unsuccessfully!")
+            ' The failure message goes to the output after the summary line. For aborts and
+            ' missing devices, it is the text given at RaiseEvent.
+            UpdateTextBox(message)
+        End If
+        ' This clears any abort request so the next wait loop starts fresh.
+        quitWait = False
+    End Sub
+
+#End Region
+
+#Region "Flash Recovery"
+
+    Private Sub btnFlashRecovery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlashRecovery.Click
+        Dim recoveryDialog As New OpenFileDialog()
+        With recoveryDialog
+            .Title = "Choose recovery image"
+            .Filter = "Android recovery images (*.img)|*.img"
+        End With
+
+        If recoveryDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim NewTh As New Thread(AddressOf FlashRecovery)
+            NewTh.Start(recoveryDialog.FileName)
+            StatusForm.Text = "Flashing recovery..."
+            StatusForm.ShowDialog(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' This follows the same flow as FlashBootImg, but for the recovery partition: erase, flash,
+    ''' then an optional reboot.
+    ''' </summary>
+    Public Sub FlashRecovery(ByVal filePath As String)
+        Try
+            'get command
+            Dim flashCommand As FastbootCommand = Fastboot.FormFastbootCommand("flash recovery """ & filePath & """")
+            Dim rebootCommand As FastbootCommand = Fastboot.FormFastbootCommand("reboot")
+            Dim wipeCommand As FastbootCommand = Fastboot.FormFastbootCommand("erase recovery")
+            'check if device is connected
+            If My.Settings.WaitForDevice Then
+                UpdateStatus("Waiting for device... (press 'Esc' to quit)")
+                While (android.ConnectedDevices.Count <= 0)
+                    If quitWait = True Then
+                        'operation aborted
+                        RaiseEvent RecoveryFlashed(False, "Operation was aborted by user.")
+                        Exit Sub
+                    End If
+                End While
+            Else
+                If Not android.ConnectedDevices.Count >= 1 Then
+                    'abort
+                    RaiseEvent RecoveryFlashed(False, "No device connected.")
+                    Exit Sub
+                End If
+            End If
+            'get connected device
+            strAndroidSerial = android.ConnectedDevices(0)
+            device = android.GetConnectedDevice(strAndroidSerial)
+            'check if we are in fastboot
+            If device.State <> DeviceState.FASTBOOT Then
+                MessageBox.Show("Your device must be booted into Fastboot mode before flashing recovery.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                'abort
+                RaiseEvent RecoveryFlashed(False, "Device not in fastboot mode.")
+                Exit Sub
+            End If
+            'wipe recovery
+            UpdateStatus("Wiping recovery partition...")
+            Fastboot.ExecuteFastbootCommand(wipeCommand)
+            'flash image
+            UpdateStatus("Flashing recovery image...")
+            Fastboot.ExecuteFastbootCommand(flashCommand)
+            'reboot
+            If My.Settings.RebootAfterFlash = True Then
+                UpdateStatus("Rebooting device...")
+                Fastboot.ExecuteFastbootCommand(rebootCommand)
+            End If
+            'we're good
+            RaiseEvent RecoveryFlashed(True, "")
+        Catch ex As Exception
+            'error
+            RaiseEvent RecoveryFlashed(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub FlashRecovery_RecoveryFlashed(ByVal successful As Boolean, ByVal message As String) Handles Me.RecoveryFlashed
+        If InvokeRequired Then
+            ' The handler is marshalled to the UI thread as in FlashKernel_KernelFlashed, and the
+            ' worker waits until it finishes.
+            Invoke(New Action(Of Boolean, String)(AddressOf FlashRecovery_RecoveryFlashed), successful, message)
+            Exit Sub
+        End If
+
+        If successful = True Then
+            MessageBox.Show("Recovery flashed successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox("Recovery flashed successfully!")
+        Else
+            MessageBox.Show("Recovery flashed unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("Recovery flashed unsuccessfully!")
+            UpdateTextBox(message)
+        End If
+        ' This clears any abort request so the next wait loop starts fresh.
+        quitWait = False
+    End Sub
+
+#End Region
+
+#Region "Flash System"
+
+    Private Sub btnFlashSystem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlashSystem.Click
+        Dim systemDialog As New OpenFileDialog()
+        With systemDialog
+            .Title = "Choose system image"
+            .Filter = "Android system images (*.img)|*.img"
+        End With
+
+        If systemDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim NewTh As New Thread(AddressOf FlashSystem)
+            NewTh.Start(systemDialog.FileName)
+            StatusForm.Text = "Flashing system..."
+            StatusForm.ShowDialog(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' This follows the same flow as FlashBootImg, but for the system partition: erase, flash, then
+    ''' an optional reboot.
+    ''' </summary>
+    Public Sub FlashSystem(ByVal filePath As String)
+        Try
+            'get command
+            Dim flashCommand As FastbootCommand = Fastboot.FormFastbootCommand("flash system """ & filePath & """")
+            Dim rebootCommand As FastbootCommand = Fastboot.FormFastbootCommand("reboot")
+            Dim wipeCommand As FastbootCommand = Fastboot.FormFastbootCommand("erase system")
+            'check if device is connected
+            If My.Settings.WaitForDevice Then
+                UpdateStatus("Waiting for device... (press 'Esc' to quit)")
+                While (android.ConnectedDevices.Count <= 0)
+                    If quitWait = True Then
+                        'operation aborted
+                        RaiseEvent SystemFlashed(False, "Operation was aborted by user.")
+                        Exit Sub
+                    End If
+                End While
+            Else
+                If Not android.ConnectedDevices.Count >= 1 Then
+                    'abort
+                    RaiseEvent SystemFlashed(False, "No device connected.")
+                    Exit Sub
+                End If
+            End If
+            'get connected device
+            strAndroidSerial = android.ConnectedDevices(0)
+            device = android.GetConnectedDevice(strAndroidSerial)
+            'check if we are in fastboot
+            If device.State <> DeviceState.FASTBOOT Then
+                MessageBox.Show("Your device must be booted into Fastboot mode before flashing system.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                'abort
+                RaiseEvent SystemFlashed(False, "Device not in fastboot mode.")
+                Exit Sub
+            End If
+            'wipe system
+            UpdateStatus("Wiping system partition...")
+            Fastboot.ExecuteFastbootCommand(wipeCommand)
+            'flash image
+            UpdateStatus("Flashing system image...")
+            Fastboot.ExecuteFastbootCommand(flashCommand)
+            'reboot
+            If My.Settings.RebootAfterFlash = True Then
+                UpdateStatus("Rebooting device...")
+                Fastboot.ExecuteFastbootCommand(rebootCommand)
+            End If
+            'we're good
+            RaiseEvent SystemFlashed(True, "")
+        Catch ex As Exception
+            'error
+            RaiseEvent SystemFlashed(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub FlashSystem_SystemFlashed(ByVal successful As Boolean, ByVal message As String) Handles Me.SystemFlashed
+        If InvokeRequired Then
+            ' The handler is marshalled to the UI thread as in FlashKernel_KernelFlashed, and the
+            ' worker waits until it finishes.
+            Invoke(New Action(Of Boolean, String)(AddressOf FlashSystem_SystemFlashed), successful, message)
+            Exit Sub
+        End If
+
+        If successful = True Then
+            MessageBox.Show("System flashed successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox("System flashed successfully!")
+        Else
+            MessageBox.Show("System flashed unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("System flashed unsuccessfully!")
+            UpdateTextBox(message)
+        End If
+        ' This clears any abort request so the next wait loop starts fresh.
+        quitWait = False
+    End Sub
+
+#End Region
+
+#Region "Flash Data"
+
+    Private Sub btnFlashData_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlashData.Click
+        Dim DataDialog As New OpenFileDialog()
+        With DataDialog
+            .Title = "Choose data image"
+            .Filter = "Android data images (*.img)|*.img"
+        End With
+
+        If DataDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim NewTh As New Thread(AddressOf FlashData)
+            NewTh.Start(DataDialog.FileName)
+            StatusForm.Text = "Flashing data..."
+            StatusForm.ShowDialog(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' This follows the same flow as FlashBootImg, but it flashes the userdata partition after a
+    ''' full wipe.
+    ''' </summary>
+    Public Sub FlashData(ByVal filePath As String)
+        Try
+            'get command
+            Dim flashCommand As FastbootCommand = Fastboot.FormFastbootCommand("flash userdata """ & filePath & """")
+            Dim rebootCommand As FastbootCommand = Fastboot.FormFastbootCommand("reboot")
+            ' The -w option wipes user data (and cache) instead of erasing one named partition, so
+            ' this clears more than the userdata image that is flashed next.
+            Dim wipeCommand As FastbootCommand = Fastboot.FormFastbootCommand("-w")
+            'check if device is connected
+            If My.Settings.WaitForDevice Then
+                UpdateStatus("Waiting for device... (press 'Esc' to quit)")
+                While (android.ConnectedDevices.Count <= 0)
+                    If quitWait = True Then
+                        'operation aborted
+                        RaiseEvent DataFlashed(False, "Operation was aborted by user.")
+                        Exit Sub
+                    End If
+                End While
+            Else
+                If Not android.ConnectedDevices.Count >= 1 Then
+                    'abort
+                    RaiseEvent DataFlashed(False, "No device connected.")
+                    Exit Sub
+                End If
+            End If
+            'get connected device
+            strAndroidSerial = android.ConnectedDevices(0)
+            device = android.GetConnectedDevice(strAndroidSerial)
+            'check if we are in fastboot
+            If device.State <> DeviceState.FASTBOOT Then
+                MessageBox.Show("Your device must be booted into Fastboot mode before flashing data.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                'abort
+                RaiseEvent DataFlashed(False, "Device not in fastboot mode.")
+                Exit Sub
+            End If
+            'erase data
+            UpdateStatus("Erasing user data...")
+            Fastboot.ExecuteFastbootCommand(wipeCommand)
+            'flash image
+            UpdateStatus("Flashing data image...")
+            Fastboot.ExecuteFastbootCommand(flashCommand)
+            'reboot
+            If My.Settings.RebootAfterFlash = True Then
+                UpdateStatus("Rebooting device...")
+                Fastboot.ExecuteFastbootCommand(rebootCommand)
+            End If
+            'we're good
+            RaiseEvent DataFlashed(True, "")
+        Catch ex As Exception
+            'error
+            RaiseEvent DataFlashed(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub FlashData_DataFlashed(ByVal successful As Boolean, ByVal message As String) Handles Me.DataFlashed
+        If InvokeRequired Then
+            ' The handler is marshalled to the UI thread as in FlashKernel_KernelFlashed, and the
+            ' worker waits until it finishes.
+            Invoke(New Action(Of Boolean, String)(AddressOf FlashData_DataFlashed), successful, message)
+            Exit Sub
+        End If
+
+        If successful = True Then
+            MessageBox.Show("Data flashed successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox("Data flashed successfully!")
+        Else
+            MessageBox.Show("Data flashed unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("Data flashed unsuccessfully!")
+            UpdateTextBox(message)
+        End If
+        ' This clears any abort request so the next wait loop starts fresh.
+        quitWait = False
+    End Sub
+
+#End Region
+
+#Region "Flash Splash"
+
+    Private Sub btnFlashSplash_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlashSplash.Click
+        Dim SplashDialog As New OpenFileDialog()
+        With SplashDialog
+            .Title = "Choose splash image"
+            .Filter = "Android splash images (*.img)|*.img"
+        End With
+
+        If SplashDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim NewTh As New Thread(AddressOf FlashSplash)
+            NewTh.Start(SplashDialog.FileName)
+            StatusForm.Text = "Flashing splash..."
+            StatusForm.ShowDialog(Me)
+        End If
+    End Sub
+
+#End Region
+
+#End Region
+
+End Class
