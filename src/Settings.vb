@@ -102,7 +102,7 @@ Public Class Settings
     End Sub
 
     Private Sub btnBrowseForFramework_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBrowseForFramework.Click
-        Dim t As New Threading.Thread(AddressOf Toolbox.GetFramework)
+        Dim t As New Threading.Thread(AddressOf My.Forms.Toolbox.GetFramework)
         t.Start("settings")
     End Sub
 End Class

@@ -572,6 +572,82 @@ Partial Public Class Toolbox
         End If
     End Sub
 
+    ''' <summary>
+    ''' This follows the same flow as FlashRecovery, but for the splash partition: erase, flash,
+    ''' then an optional reboot.
+    ''' </summary>
+    Public Sub FlashSplash(ByVal filePath As String)
+        Try
+            'get command
+            Dim flashCommand As FastbootCommand = Fastboot.FormFastbootCommand("flash splash """ & filePath & """")
+            Dim rebootCommand As FastbootCommand = Fastboot.FormFastbootCommand("reboot")
+            Dim wipeCommand As FastbootCommand = Fastboot.FormFastbootCommand("erase splash")
+            'check if device is connected
+            If My.Settings.WaitForDevice Then
+                UpdateStatus("Waiting for device... (press 'Esc' to quit)")
+                While (android.ConnectedDevices.Count <= 0)
+                    If quitWait = True Then
+                        'operation aborted
+                        RaiseEvent SplashFlashed(False, "Operation was aborted by user.")
+                        Exit Sub
+                    End If
+                End While
+            Else
+                If Not android.ConnectedDevices.Count >= 1 Then
+                    'abort
+                    RaiseEvent SplashFlashed(False, "No device connected.")
+                    Exit Sub
+                End If
+            End If
+            'get connected device
+            strAndroidSerial = android.ConnectedDevices(0)
+            device = android.GetConnectedDevice(strAndroidSerial)
+            'check if we are in fastboot
+            If device.State <> DeviceState.FASTBOOT Then
+                MessageBox.Show("Your device must be booted into Fastboot mode before flashing splash.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                'abort
+                RaiseEvent SplashFlashed(False, "Device not in fastboot mode.")
+                Exit Sub
+            End If
+            'wipe splash
+            UpdateStatus("Wiping splash partition...")
+            Fastboot.ExecuteFastbootCommand(wipeCommand)
+            'flash image
+            UpdateStatus("Flashing splash image...")
+            Fastboot.ExecuteFastbootCommand(flashCommand)
+            'reboot
+            If My.Settings.RebootAfterFlash = True Then
+                UpdateStatus("Rebooting device...")
+                Fastboot.ExecuteFastbootCommand(rebootCommand)
+            End If
+            'we're good
+            RaiseEvent SplashFlashed(True, "")
+        Catch ex As Exception
+            'error
+            RaiseEvent SplashFlashed(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub FlashSplash_SplashFlashed(ByVal successful As Boolean, ByVal message As String) Handles Me.SplashFlashed
+        If InvokeRequired Then
+            Invoke(New Action(Of Boolean, String)(AddressOf FlashSplash_SplashFlashed), successful, message)
+            Exit Sub
+        End If
+
+        If successful = True Then
+            MessageBox.Show("Splash flashed successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox("Splash flashed successfully!")
+        Else
+            MessageBox.Show("Splash flashed unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("Splash flashed unsuccessfully!")
+            UpdateTextBox(message)
+        End If
+        ' This clears any abort request so the next wait loop starts fresh.
+        quitWait = False
+    End Sub
+
 #End Region
 
 #End Region

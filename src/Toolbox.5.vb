@@ -8,6 +8,13 @@ Partial Public Class Toolbox
     Inherits System.Windows.Forms.Form
 
 #Region "Signing APKs"
+    ''' <summary>
+    ''' The worker that btnSignAPK_Click starts: it hands the chosen files to SignAPK.
+    ''' </summary>
+    Public Sub SignAPKButton(ByVal apks() As String)
+        SignAPK(apks)
+    End Sub
+
     Public Sub SignAPK(ByVal apks() As String)
         For Each s As String In apks
             UpdateStatus("Signing '" & New System.IO.FileInfo(s).Name & "'...")

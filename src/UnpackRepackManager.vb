@@ -107,11 +107,11 @@ Public Class UnpackRepackManager
                     'Define the device in the toolbox object
                     With toolbox
                         ' Only the first connected device is used, even when several are attached.
-                        strAndroidSerial = .android.ConnectedDevices(0)
-                        device = .android.GetConnectedDevice(strAndroidSerial)
+                        .strAndroidSerial = .android.ConnectedDevices(0)
+                        .device = .android.GetConnectedDevice(.strAndroidSerial)
                         ' The system app list comes from an adb shell, so the device must be fully
                         ' booted. Any other state stops here.
-                        If device.State <> DeviceState.ONLINE Then
+                        If .device.State <> DeviceState.ONLINE Then
                             MessageBox.Show("Your device must be booted into Android OS before choosing apps to unpack.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                             Exit Sub
                         End If
