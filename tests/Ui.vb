@@ -1,0 +1,222 @@
+Imports System.Reflection
+Imports System.Threading
+Imports Android_Ultimate_Toolbox_Pro
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Runs the program's forms on one UI thread with its own message loop, as the program does, gives
+''' each test a fresh main window, settings and stand-in phone, and answers the message boxes and
+''' dialogs that the code opens.
+''' </summary>
+Friend Module Ui
+    Private marshal As Control
+    Private ReadOnly startLock As New Object
+
+    ''' <summary>
+    ''' The checkout's top folder.
+    ''' </summary>
+    Public ReadOnly Property RepoRoot As String
+        Get
+            Dim folder As String = AppDomain.CurrentDomain.BaseDirectory
+            Do Until Directory.Exists(Path.Combine(folder, "stubs", "Phone"))
+                folder = Path.GetDirectoryName(folder.TrimEnd("/"c))
+            Loop
+            Return folder
+        End Get
+    End Property
+
+    Private Sub Start()
+        SyncLock startLock
+            If marshal IsNot Nothing Then Return
+            ' The stand-in phone's adb and fastboot, and the java launcher, come first on PATH.
+            Environment.SetEnvironmentVariable("PATH", Path.Combine(RepoRoot, "stubs", "Phone") & ":" &
+                                               Path.Combine(RepoRoot, "setup", "launchers") & ":" & Environment.GetEnvironmentVariable("PATH"))
+            Dim ready As New ManualResetEvent(False)
+            Dim uiThread As New Thread(Sub()
+                                           marshal = New Control
+                                           marshal.CreateControl()
+                                           Dim handle As IntPtr = marshal.Handle
+                                           ready.Set()
+                                           Application.Run()
+                                       End Sub)
+            uiThread.IsBackground = True
+            uiThread.SetApartmentState(ApartmentState.STA)
+            uiThread.Start()
+            ready.WaitOne()
+        End SyncLock
+    End Sub
+
+    Public Function OnUI(Of T)(ByVal f As Func(Of T)) As T
+        Start()
+        Return DirectCast(marshal.Invoke(f), T)
+    End Function
+
+    Public Sub OnUI(ByVal a As Action)
+        Start()
+        marshal.Invoke(a)
+    End Sub
+
+    ''' <summary>
+    ''' Settings as a user who has started the program before and wants no waiting.
+    ''' </summary>
+    Public Function Settings() As Android_Ultimate_Toolbox_Pro.My.MySettings
+        Dim s As Android_Ultimate_Toolbox_Pro.My.MySettings = Android_Ultimate_Toolbox_Pro.My.MySettings.Default
+        s.Reset()
+        s.FirstLaunch = False
+        s.AutoUpdateCheck = False
+        s.WaitForDevice = False
+        s.AskForFrameworkDependencies = False
+        Toolbox.quitWait = False
+        Return s
+    End Function
+
+    ''' <summary>
+    ''' A fresh main window, shown, with fresh settings.
+    ''' </summary>
+    Public Function ShowToolbox() As Toolbox
+        Settings()
+        Return OnUI(Function()
+                        If Android_Ultimate_Toolbox_Pro.My.MyProject.Forms.m_Toolbox IsNot Nothing Then Android_Ultimate_Toolbox_Pro.My.MyProject.Forms.Toolbox = Nothing
+                        Dim box As Toolbox = Android_Ultimate_Toolbox_Pro.My.MyProject.Forms.Toolbox
+                        box.Show()
+                        Return box
+                    End Function)
+    End Function
+
+    ''' <summary>
+    ''' The output box's text, read on the UI thread.
+    ''' </summary>
+    Public Function Output(ByVal box As Toolbox) As String
+        Return OnUI(Function() box.txtOutput.Text)
+    End Function
+
+    Public Class Reply
+        Public ReadOnly Find As String
+        Public ReadOnly Press As String
+        Public ReadOnly Fill As String
+
+        Public Sub New(ByVal find As String, ByVal press As String, Optional ByVal fill As String = Nothing)
+            Me.Find = find
+            Me.Press = press
+            Me.Fill = fill
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' Runs action on a thread of its own, as a click or its worker runs, while the replies answer
+    ''' in turn the windows that it opens: each waits for a dialog whose text holds Find, puts Fill in
+    ''' its text box when given and presses its button Press. Returns the texts of the dialogs
+    ''' answered; a message box that no reply expects fails the test.
+    ''' </summary>
+    Public Function Answer(ByVal action As Action, ByVal ParamArray replies() As Reply) As List(Of String)
+        Start()
+        Dim seen As New List(Of String)
+        Dim failure As Exception = Nothing
+        Dim worker As New Thread(Sub()
+                                     Try
+                                         action()
+                                     Catch ex As Exception
+                                         failure = ex
+                                     End Try
+                                 End Sub)
+        worker.IsBackground = True
+        worker.Start()
+        Dim deadline As Date = Now.AddSeconds(180)
+        Dim answered As Integer = 0
+        While worker.IsAlive OrElse answered < replies.Length
+            If Now > deadline Then Throw New TimeoutException("Still waiting after the dialogs " & String.Join(" | ", seen))
+            Dim unexpected As String = OnUI(Function() AnswerOne(replies, answered, seen))
+            If unexpected IsNot Nothing Then Throw New Xunit.Sdk.XunitException("Unexpected dialog: " & unexpected & " after " & String.Join(" | ", seen))
+            If Not worker.IsAlive AndAlso answered < replies.Length AndAlso Not OnUI(Function() OpenDialogs().Any()) Then
+                Throw New Xunit.Sdk.XunitException("No dialog holds '" & replies(answered).Find & "'; dialogs: " & String.Join(" | ", seen))
+            End If
+            Thread.Sleep(100)
+        End While
+        If failure IsNot Nothing Then Throw New Exception("The action failed: " & failure.Message, failure)
+        Return seen
+    End Function
+
+    Private Function OpenDialogs() As IEnumerable(Of Form)
+        Return Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal).ToList()
+    End Function
+
+    Private Function AnswerOne(ByVal replies() As Reply, ByRef answered As Integer, ByVal seen As List(Of String)) As String
+        For Each dialog As Form In OpenDialogs()
+            Dim text As String = TextOf(dialog)
+            If answered < replies.Length AndAlso text.Contains(replies(answered).Find) Then
+                Dim reply As Reply = replies(answered)
+                answered += 1
+                seen.Add(text)
+                If reply.Fill IsNot Nothing Then
+                    Dim box As Control = Descendants(dialog).First(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox)
+                    box.Text = reply.Fill
+                End If
+                Dim button As Button = Descendants(dialog).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = reply.Press)
+                If button Is Nothing Then Return text & " (no button '" & reply.Press & "')"
+                button.PerformClick()
+                Return Nothing
+            End If
+            If dialog.GetType().Name = "MessageBoxForm" Then
+                dialog.Close()
+                Return text
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    Private Function Descendants(ByVal parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
+    ''' <summary>
+    ''' A dialog's title and the texts that it shows; a message box keeps its text in a field.
+    ''' </summary>
+    Private Function TextOf(ByVal dialog As Form) As String
+        Dim field As FieldInfo = dialog.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+        Dim shown As String = If(field IsNot Nothing, CStr(field.GetValue(dialog)), String.Join(" ", Descendants(dialog).Select(Function(c) c.Text)))
+        Return dialog.Text & ": " & shown
+    End Function
+End Module
+
+''' <summary>
+''' A fresh stand-in phone for one test, which PHONE_DIR points the adb and fastboot launchers at.
+''' </summary>
+Public Class TestPhone
+    Implements IDisposable
+
+    Public ReadOnly Folder As String = Path.Combine(Path.GetTempPath(), "phone-" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        StandInPhone.Phone.Init(Folder)
+        Environment.SetEnvironmentVariable("PHONE_DIR", Folder)
+    End Sub
+
+    ''' <summary>
+    ''' Where a path on the phone lies in its folder.
+    ''' </summary>
+    Public Function Host(ByVal devicePath As String) As String
+        Return Path.Combine(Folder, "fs", devicePath.TrimStart("/"c))
+    End Function
+
+    Public Function Partition(ByVal name As String) As String
+        Return Path.Combine(Folder, "partitions", name & ".img")
+    End Function
+
+    ''' <summary>
+    ''' "device", "recovery" or "bootloader".
+    ''' </summary>
+    Public Property State As String
+        Get
+            Return File.ReadAllText(Path.Combine(Folder, "state")).Trim()
+        End Get
+        Set(ByVal value As String)
+            File.WriteAllText(Path.Combine(Folder, "state"), value)
+        End Set
+    End Property
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Environment.SetEnvironmentVariable("PHONE_DIR", Nothing)
+        If Directory.Exists(Folder) Then Directory.Delete(Folder, True)
+    End Sub
+End Class
