@@ -69,6 +69,29 @@ Partial Public Class Toolbox
         StatusForm.Status = strStatus
     End Sub
 
+    ''' <summary>
+    ''' Takes the first connected device, waiting for one while the WaitForDevice setting asks it
+    ''' (Esc aborts), and checks that it is in one of the given states; otherwise it shows the
+    ''' warning. Returns why the job cannot go on, or Nothing when it can.
+    ''' </summary>
+    Private Function CheckDevice(ByVal warning As String, ByVal reason As String, ByVal ParamArray states() As DeviceState) As String
+        If My.Settings.WaitForDevice Then
+            UpdateStatus("Waiting for device... (press 'Esc' to quit)")
+            While android.ConnectedDevices.Count <= 0
+                If quitWait Then Return "Operation was aborted by user."
+            End While
+        ElseIf android.ConnectedDevices.Count = 0 Then
+            Return "No device connected."
+        End If
+        strAndroidSerial = android.ConnectedDevices(0)
+        device = android.GetConnectedDevice(strAndroidSerial)
+        If Not states.Contains(device.State) Then
+            MessageBox.Show(warning, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+            Return reason
+        End If
+        Return Nothing
+    End Function
+
 #Region "Flash Kernel"
 
     Private Sub btnFlashKernel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFlashKernel.Click
@@ -582,31 +605,10 @@ Partial Public Class Toolbox
             Dim flashCommand As FastbootCommand = Fastboot.FormFastbootCommand("flash splash """ & filePath & """")
             Dim rebootCommand As FastbootCommand = Fastboot.FormFastbootCommand("reboot")
             Dim wipeCommand As FastbootCommand = Fastboot.FormFastbootCommand("erase splash")
-            'check if device is connected
-            If My.Settings.WaitForDevice Then
-                UpdateStatus("Waiting for device... (press 'Esc' to quit)")
-                While (android.ConnectedDevices.Count <= 0)
-                    If quitWait = True Then
-                        'operation aborted
-                        RaiseEvent SplashFlashed(False, "Operation was aborted by user.")
-                        Exit Sub
-                    End If
-                End While
-            Else
-                If Not android.ConnectedDevices.Count >= 1 Then
-                    'abort
-                    RaiseEvent SplashFlashed(False, "No device connected.")
-                    Exit Sub
-                End If
-            End If
-            'get connected device
-            strAndroidSerial = android.ConnectedDevices(0)
-            device = android.GetConnectedDevice(strAndroidSerial)
-            'check if we are in fastboot
-            If device.State <> DeviceState.FASTBOOT Then
-                MessageBox.Show("Your device must be booted into Fastboot mode before flashing splash.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                'abort
-                RaiseEvent SplashFlashed(False, "Device not in fastboot mode.")
+            'check that the device is in fastboot
+            Dim stopReason As String = CheckDevice("Your device must be booted into Fastboot mode before flashing splash.", "Device not in fastboot mode.", DeviceState.FASTBOOT)
+            If stopReason IsNot Nothing Then
+                RaiseEvent SplashFlashed(False, stopReason)
                 Exit Sub
             End If
             'wipe splash
@@ -642,6 +644,240 @@ Partial Public Class Toolbox
             MessageBox.Show("Splash flashed unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
             StatusForm.Close()
             UpdateTextBox("Splash flashed unsuccessfully!")
+            UpdateTextBox(message)
+        End If
+        ' This clears any abort request so the next wait loop starts fresh.
+        quitWait = False
+    End Sub
+
+#End Region
+
+#Region "Flash Update"
+
+    Private Sub btnFlashUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnFlashUpdate.Click
+        Dim updateDialog As New OpenFileDialog()
+        With updateDialog
+            .Title = "Choose update file"
+            .Filter = "Android update (*.zip)|*.zip"
+        End With
+
+        If updateDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim NewTh As New Thread(AddressOf FlashUpdate)
+            NewTh.Start(updateDialog.FileName)
+            StatusForm.Text = "Flashing update..."
+            StatusForm.ShowDialog(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Copies the update to /sdcard/update.zip, asks the custom recovery to install it through its
+    ''' extendedcommand file and reboots into recovery, which then installs it.
+    ''' </summary>
+    Public Sub FlashUpdate(ByVal filePath As String)
+        Try
+            'get command
+            Dim pushCommand As AdbCommand = Adb.FormAdbCommand("push """ & filePath & """ /sdcard/update.zip")
+            Dim scriptCommand As AdbCommand = Adb.FormAdbCommand("shell ""echo 'install_zip(\""/sdcard/update.zip\"");' > /cache/recovery/extendedcommand""")
+            Dim rebootCommand As AdbCommand = Adb.FormAdbCommand("reboot recovery")
+            'check that the device is in Android or recovery
+            Dim stopReason As String = CheckDevice("Your device must be booted into Android OS or in recovery mode before flashing an update.",
+                                                   "Device not booted into Android OS or recovery mode.", DeviceState.ONLINE, DeviceState.RECOVERY)
+            If stopReason IsNot Nothing Then
+                RaiseEvent UpdateStarted(False, stopReason)
+                Exit Sub
+            End If
+            'copy the update
+            UpdateStatus("Copying update to the device...")
+            UpdateTextBox(Adb.ExecuteAdbCommand(pushCommand))
+            'tell the recovery what to install
+            UpdateStatus("Preparing the recovery...")
+            UpdateTextBox(Adb.ExecuteAdbCommand(scriptCommand))
+            'reboot into recovery
+            UpdateStatus("Rebooting device in recovery mode...")
+            Adb.ExecuteAdbCommand(rebootCommand)
+            'we're good
+            RaiseEvent UpdateStarted(True, "")
+        Catch ex As Exception
+            'error
+            RaiseEvent UpdateStarted(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub FlashUpdate_UpdateStarted(ByVal successful As Boolean, ByVal message As String) Handles Me.UpdateStarted
+        If InvokeRequired Then
+            Invoke(New Action(Of Boolean, String)(AddressOf FlashUpdate_UpdateStarted), successful, message)
+            Exit Sub
+        End If
+
+        If successful = True Then
+            MessageBox.Show("Your device is rebooting into recovery, which will now install the update.", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox("Update flashing started successfully!")
+        Else
+            MessageBox.Show("Update flashing didn't start successfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("Update flashing didn't start successfully!")
+            UpdateTextBox(message)
+        End If
+        ' This clears any abort request so the next wait loop starts fresh.
+        quitWait = False
+    End Sub
+
+#End Region
+
+#Region "Wipe"
+
+    Private Sub btnWipe_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnWipe.Click
+        Dim wipeDialog As New WipeConfigurator
+        If wipeDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            With wipeDialog
+                wipeSystem = .chbSystem.Checked
+                wipeBoot = .chbBoot.Checked
+                wipeData = .chbData.Checked
+                wipeCache = .chbCache.Checked
+                wipeRecovery = .chbRecovery.Checked
+            End With
+            Dim NewTh As New Thread(AddressOf Wipe)
+            NewTh.Start()
+            StatusForm.Text = "Wiping..."
+            StatusForm.ShowDialog(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Erases each partition picked in the WipeConfigurator with fastboot; data is userdata.
+    ''' </summary>
+    Public Sub Wipe()
+        Try
+            'check that the device is in fastboot
+            Dim stopReason As String = CheckDevice("Your device must be booted into Fastboot mode before wiping.", "Device not in fastboot mode.", DeviceState.FASTBOOT)
+            If stopReason IsNot Nothing Then
+                RaiseEvent WipeFinished(False, stopReason)
+                Exit Sub
+            End If
+            Dim partitions As New List(Of String)
+            If wipeSystem Then partitions.Add("system")
+            If wipeBoot Then partitions.Add("boot")
+            If wipeData Then partitions.Add("userdata")
+            If wipeCache Then partitions.Add("cache")
+            If wipeRecovery Then partitions.Add("recovery")
+            'wipe
+            For Each partition As String In partitions
+                UpdateStatus("Wiping " & partition & " partition...")
+                Fastboot.ExecuteFastbootCommand(Fastboot.FormFastbootCommand("erase " & partition))
+            Next
+            'reboot
+            If My.Settings.RebootAfterFlash = True Then
+                UpdateStatus("Rebooting device...")
+                Fastboot.ExecuteFastbootCommand(Fastboot.FormFastbootCommand("reboot"))
+            End If
+            'we're good
+            RaiseEvent WipeFinished(True, "")
+        Catch ex As Exception
+            'error
+            RaiseEvent WipeFinished(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub Wipe_WipeFinished(ByVal successful As Boolean, ByVal message As String) Handles Me.WipeFinished
+        If InvokeRequired Then
+            Invoke(New Action(Of Boolean, String)(AddressOf Wipe_WipeFinished), successful, message)
+            Exit Sub
+        End If
+
+        If successful = True Then
+            MessageBox.Show("Partitions wiped successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox("Partitions wiped successfully!")
+        Else
+            MessageBox.Show("Partitions wiped unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("Partitions wiped unsuccessfully!")
+            UpdateTextBox(message)
+        End If
+        ' This clears any abort request so the next wait loop starts fresh.
+        quitWait = False
+    End Sub
+
+#End Region
+
+#Region "Reboot"
+
+    Private Sub btnNormalReboot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNormalReboot.Click
+        StartReboot("reboot")
+    End Sub
+
+    Private Sub btnRebootRecovery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRebootRecovery.Click
+        StartReboot("reboot recovery")
+    End Sub
+
+    Private Sub btnRebootBootloader_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRebootBootloader.Click
+        StartReboot("reboot bootloader")
+    End Sub
+
+    Private Sub btnRebootFromFastboot_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRebootFromFastboot.Click
+        Dim NewTh As New Thread(AddressOf RebootFromFastboot)
+        NewTh.Start()
+        StatusForm.Text = "Rebooting..."
+        StatusForm.ShowDialog(Me)
+    End Sub
+
+    Private Sub StartReboot(ByVal command As String)
+        Dim NewTh As New Thread(AddressOf Reboot)
+        NewTh.Start(command)
+        StatusForm.Text = "Rebooting..."
+        StatusForm.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Sends an adb reboot command (reboot, reboot recovery or reboot bootloader) to a device in
+    ''' Android or recovery.
+    ''' </summary>
+    Public Sub Reboot(ByVal command As String)
+        Try
+            Dim stopReason As String = CheckDevice("Your device must be booted into Android OS or in recovery mode before rebooting it.",
+                                                   "Device not booted into Android OS or recovery mode.", DeviceState.ONLINE, DeviceState.RECOVERY)
+            If stopReason IsNot Nothing Then
+                RaiseEvent PhoneRebooted(False, stopReason)
+                Exit Sub
+            End If
+            UpdateStatus("Rebooting device...")
+            Adb.ExecuteAdbCommand(Adb.FormAdbCommand(command))
+            RaiseEvent PhoneRebooted(True, "")
+        Catch ex As Exception
+            RaiseEvent PhoneRebooted(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub RebootFromFastboot()
+        Try
+            Dim stopReason As String = CheckDevice("Your device must be booted into Fastboot mode before rebooting from fastboot.", "Device not in fastboot mode.", DeviceState.FASTBOOT)
+            If stopReason IsNot Nothing Then
+                RaiseEvent PhoneRebooted(False, stopReason)
+                Exit Sub
+            End If
+            UpdateStatus("Rebooting device...")
+            Fastboot.ExecuteFastbootCommand(Fastboot.FormFastbootCommand("reboot"))
+            RaiseEvent PhoneRebooted(True, "")
+        Catch ex As Exception
+            RaiseEvent PhoneRebooted(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub Reboot_PhoneRebooted(ByVal successful As Boolean, ByVal message As String) Handles Me.PhoneRebooted
+        If InvokeRequired Then
+            Invoke(New Action(Of Boolean, String)(AddressOf Reboot_PhoneRebooted), successful, message)
+            Exit Sub
+        End If
+
+        If successful = True Then
+            MessageBox.Show("Device rebooted successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox("Device rebooted successfully!")
+        Else
+            MessageBox.Show("Device rebooted unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("Device rebooted unsuccessfully!")
             UpdateTextBox(message)
         End If
         ' This clears any abort request so the next wait loop starts fresh.

@@ -95,19 +95,22 @@ Friend Module Ui
         Public ReadOnly Find As String
         Public ReadOnly Press As String
         Public ReadOnly Fill As String
+        Public ReadOnly Check As String()
 
-        Public Sub New(ByVal find As String, ByVal press As String, Optional ByVal fill As String = Nothing)
+        Public Sub New(ByVal find As String, ByVal press As String, Optional ByVal fill As String = Nothing, Optional ByVal check As String() = Nothing)
             Me.Find = find
             Me.Press = press
             Me.Fill = fill
+            Me.Check = If(check, {})
         End Sub
     End Class
 
     ''' <summary>
     ''' Runs action on a thread of its own, as a click or its worker runs, while the replies answer
     ''' in turn the windows that it opens: each waits for a dialog whose text holds Find, puts Fill in
-    ''' its text box when given and presses its button Press. Returns the texts of the dialogs
-    ''' answered; a message box that no reply expects fails the test.
+    ''' its text box when given, checks the boxes named in Check and presses its button Press.
+    ''' Returns the texts of the dialogs answered; a message box that no reply expects fails the
+    ''' test.
     ''' </summary>
     Public Function Answer(ByVal action As Action, ByVal ParamArray replies() As Reply) As List(Of String)
         Start()
@@ -122,11 +125,12 @@ Friend Module Ui
                                  End Sub)
         worker.IsBackground = True
         worker.Start()
-        Dim deadline As Date = Now.AddSeconds(180)
+        Dim deadline As Date = Now.AddSeconds(60)
         Dim answered As Integer = 0
+        Dim pressed As New HashSet(Of Form)
         While worker.IsAlive OrElse answered < replies.Length
             If Now > deadline Then Throw New TimeoutException("Still waiting after the dialogs " & String.Join(" | ", seen))
-            Dim unexpected As String = OnUI(Function() AnswerOne(replies, answered, seen))
+            Dim unexpected As String = OnUI(Function() AnswerOne(replies, answered, seen, pressed))
             If unexpected IsNot Nothing Then Throw New Xunit.Sdk.XunitException("Unexpected dialog: " & unexpected & " after " & String.Join(" | ", seen))
             If Not worker.IsAlive AndAlso answered < replies.Length AndAlso Not OnUI(Function() OpenDialogs().Any()) Then
                 Throw New Xunit.Sdk.XunitException("No dialog holds '" & replies(answered).Find & "'; dialogs: " & String.Join(" | ", seen))
@@ -141,20 +145,25 @@ Friend Module Ui
         Return Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal).ToList()
     End Function
 
-    Private Function AnswerOne(ByVal replies() As Reply, ByRef answered As Integer, ByVal seen As List(Of String)) As String
-        For Each dialog As Form In OpenDialogs()
+    Private Function AnswerOne(ByVal replies() As Reply, ByRef answered As Integer, ByVal seen As List(Of String), ByVal pressed As HashSet(Of Form)) As String
+        For Each dialog As Form In OpenDialogs().Where(Function(f) Not pressed.Contains(f))
             Dim text As String = TextOf(dialog)
             If answered < replies.Length AndAlso text.Contains(replies(answered).Find) Then
                 Dim reply As Reply = replies(answered)
                 answered += 1
                 seen.Add(text)
                 If reply.Fill IsNot Nothing Then
-                    Dim box As Control = Descendants(dialog).First(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox)
+                    Dim box As Control = Descendants(dialog).First(Function(c) TypeOf c Is TextBox OrElse (TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown))
                     box.Text = reply.Fill
                 End If
+                For Each checkBox As CheckBox In Descendants(dialog).OfType(Of CheckBox)().Where(Function(c) reply.Check.Contains(c.Text))
+                    checkBox.Checked = True
+                Next
                 Dim button As Button = Descendants(dialog).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = reply.Press)
                 If button Is Nothing Then Return text & " (no button '" & reply.Press & "')"
-                button.PerformClick()
+                ' Posted rather than called, since the press may open a dialog of its own.
+                pressed.Add(dialog)
+                dialog.BeginInvoke(New Action(AddressOf button.PerformClick))
                 Return Nothing
             End If
             If dialog.GetType().Name = "MessageBoxForm" Then
