@@ -116,6 +116,187 @@ Partial Public Class Toolbox
         End If
     End Sub
 
+    Private Sub btnEditDeviceName_Click(sender As Object, e As EventArgs) Handles btnEditDeviceName.Click
+        If android.ConnectedDevices.Count = 0 Then
+            MessageBox.Show("Please connect a device first.", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+            Exit Sub
+        End If
+
+        strAndroidSerial = android.ConnectedDevices(0)
+        device = android.GetConnectedDevice(strAndroidSerial)
+        If device.State = DeviceState.ONLINE Then
+            Dim editDialog As New TextDialog
+            With editDialog
+                .Text = "Edit device name"
+                .Description = "Enter the new value for the device name:"
+                .InitialValue = device.BuildProp.GetProp("ro.product.model")
+            End With
+
+            If editDialog.ShowDialog(Me) = DialogResult.OK Then
+                SetBuildProperty("ro.product.model", editDialog.TextValue)
+            End If
+        Else
+            MessageBox.Show("Your device must be booted into Android OS before editing device name.", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+        End If
+    End Sub
+
+    'Root
+    Private Sub btnCheckRoot_Click(sender As Object, e As EventArgs) Handles btnCheckRoot.Click
+        If android.ConnectedDevices.Count = 0 Then
+            MessageBox.Show("Please connect a device first.", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+            Exit Sub
+        End If
+
+        strAndroidSerial = android.ConnectedDevices(0)
+        device = android.GetConnectedDevice(strAndroidSerial)
+        If device.State = DeviceState.ONLINE Then
+            Try
+                ' On a rooted device su runs id as root, which answers uid=0.
+                Dim idCommand As AdbCommand = Adb.FormAdbCommand("shell ""su -c id""")
+                If Adb.ExecuteAdbCommand(idCommand).Contains("uid=0") Then
+                    MessageBox.Show("Your device is rooted.", Text, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                    UpdateTextBox("Your device is rooted.")
+                Else
+                    MessageBox.Show("Your device is not rooted.", Text, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                    UpdateTextBox("Your device is not rooted.")
+                End If
+            Catch ex As Exception
+                MessageBox.Show("Root access was not checked successfully! Check the output for more info.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                UpdateTextBox("Root access was not checked successfully!")
+                UpdateTextBox(ex.Message)
+            End Try
+        Else
+            MessageBox.Show("Your device must be booted into Android OS before checking root access.", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+        End If
+    End Sub
+
+    Private Sub btnRootYourDevice_Click(sender As Object, e As EventArgs) Handles btnRootYourDevice.Click
+        Dim NewTh As New Thread(AddressOf RootDevice)
+        NewTh.Start()
+        StatusForm.Text = "Rooting device..."
+        StatusForm.ShowDialog(Me)
+    End Sub
+
+    ''' <summary>
+    ''' Puts the su binary from the tools folder into /system/xbin with the setuid bit set.
+    ''' </summary>
+    Public Sub RootDevice()
+        Try
+            Dim stopReason As String = CheckDevice("Your device must be booted into Android OS before rooting it.", "Device not booted into Android OS.", DeviceState.ONLINE)
+            If stopReason IsNot Nothing Then
+                RaiseEvent DeviceRooted(False, stopReason)
+                Exit Sub
+            End If
+            UpdateStatus("Mounting system as Read-Write...")
+            UpdateTextBox(Adb.ExecuteAdbCommand(Adb.FormAdbCommand("remount")))
+            UpdateStatus("Copying su to the device...")
+            UpdateTextBox(Adb.ExecuteAdbCommand(Adb.FormAdbCommand("push """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\su"" /system/xbin/su")))
+            UpdateStatus("Setting permissions...")
+            UpdateTextBox(Adb.ExecuteAdbCommand(Adb.FormAdbCommand("shell ""chmod 06755 /system/xbin/su""")))
+            RaiseEvent DeviceRooted(True, "")
+        Catch ex As Exception
+            RaiseEvent DeviceRooted(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub RootDevice_DeviceRooted(ByVal successful As Boolean, ByVal message As String) Handles Me.DeviceRooted
+        If InvokeRequired Then
+            Invoke(New Action(Of Boolean, String)(AddressOf RootDevice_DeviceRooted), successful, message)
+            Exit Sub
+        End If
+
+        If successful Then
+            MessageBox.Show("Device rooted successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox("Device rooted successfully!")
+        Else
+            MessageBox.Show("Device rooted unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("Device rooted unsuccessfully!")
+            UpdateTextBox(message)
+        End If
+        quitWait = False
+    End Sub
+
+    Private Sub btnUnrootYourDevice_Click(sender As Object, e As EventArgs) Handles btnUnrootYourDevice.Click
+        Dim NewTh As New Thread(AddressOf UnrootDevice)
+        NewTh.Start()
+        StatusForm.Text = "Unrooting device..."
+        StatusForm.ShowDialog(Me)
+    End Sub
+
+    Public Sub UnrootDevice()
+        Try
+            Dim stopReason As String = CheckDevice("Your device must be booted into Android OS before unrooting it.", "Device not booted into Android OS.", DeviceState.ONLINE)
+            If stopReason IsNot Nothing Then
+                RaiseEvent DeviceUnrooted(False, stopReason)
+                Exit Sub
+            End If
+            UpdateStatus("Mounting system as Read-Write...")
+            UpdateTextBox(Adb.ExecuteAdbCommand(Adb.FormAdbCommand("remount")))
+            UpdateStatus("Removing su from the device...")
+            UpdateTextBox(Adb.ExecuteAdbCommand(Adb.FormAdbCommand("shell ""rm /system/xbin/su""")))
+            RaiseEvent DeviceUnrooted(True, "")
+        Catch ex As Exception
+            RaiseEvent DeviceUnrooted(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub UnrootDevice_DeviceUnrooted(ByVal successful As Boolean, ByVal message As String) Handles Me.DeviceUnrooted
+        If InvokeRequired Then
+            Invoke(New Action(Of Boolean, String)(AddressOf UnrootDevice_DeviceUnrooted), successful, message)
+            Exit Sub
+        End If
+
+        If successful Then
+            MessageBox.Show("Device unrooted successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox("Device unrooted successfully!")
+        Else
+            MessageBox.Show("Device unrooted unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox("Device unrooted unsuccessfully!")
+            UpdateTextBox(message)
+        End If
+        quitWait = False
+    End Sub
+
+    'MD5
+    Private Sub btnCheckMD5_Click(sender As Object, e As EventArgs) Handles btnCheckMD5.Click
+        Dim fileDialog As New OpenFileDialog
+        With fileDialog
+            .Title = "Choose file to check"
+            .Filter = "All files (*.*)|*.*"
+        End With
+
+        If fileDialog.ShowDialog(Me) = DialogResult.OK Then
+            Dim sum As String
+            Using md5 As Security.Cryptography.MD5 = Security.Cryptography.MD5.Create(), stream As FileStream = File.OpenRead(fileDialog.FileName)
+                sum = BitConverter.ToString(md5.ComputeHash(stream)).Replace("-", "").ToLowerInvariant()
+            End Using
+            UpdateTextBox("MD5 sum of '" & New FileInfo(fileDialog.FileName).Name & "': " & sum)
+
+            Dim sumDialog As New TextDialog
+            With sumDialog
+                .Text = "Check MD5"
+                .Description = "Enter the MD5 sum to compare with:"
+            End With
+            If sumDialog.ShowDialog(Me) = DialogResult.OK Then
+                If String.Equals(sumDialog.TextValue.Trim(), sum, StringComparison.OrdinalIgnoreCase) Then
+                    MessageBox.Show("The MD5 sums match!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                    UpdateTextBox("The MD5 sums match!")
+                Else
+                    MessageBox.Show("The MD5 sums don't match!", Text, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                    UpdateTextBox("The MD5 sums don't match!")
+                End If
+            End If
+        End If
+    End Sub
+
+    Private Sub btnClearOutput_Click(sender As Object, e As EventArgs) Handles btnClearOutput.Click
+        txtOutput.Clear()
+    End Sub
+
     'Bootloader
     Private Sub btnUnlockBootloader_Click(sender As Object, e As EventArgs) Handles btnUnlockBootloader.Click
         If MessageBox.Show("Caution! Unlocking the bootloader voids your warranty and exposes your device to risk. Are you sure you want to continue?", Text, MessageBoxButtons.YesNo, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1) = DialogResult.Yes Then
