@@ -292,6 +292,131 @@ Partial Public Class Toolbox
         End If
     End Sub
 
+    Private Sub btnInstallApk_Click(sender As System.Object, e As System.EventArgs) Handles btnInstallApk.Click
+        Dim apkDialog As New OpenFileDialog
+        With apkDialog
+            .Title = "Choose APKs to install"
+            .Filter = "Android application packages (*.apk)|*.apk"
+            .Multiselect = True
+        End With
+        If apkDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim t As New Threading.Thread(AddressOf InstallAPKs)
+            t.Start(apkDialog.FileNames)
+            StatusForm.Text = "Installing APKs..."
+            StatusForm.ShowDialog(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Installs each APK with adb install; the message names those that the device refused.
+    ''' </summary>
+    Public Sub InstallAPKs(ByVal apks() As String)
+        Try
+            Dim stopReason As String = CheckDevice("Your device must be booted into Android OS before installing apps.", "Device not booted into Android OS.", DeviceState.ONLINE)
+            If stopReason IsNot Nothing Then
+                RaiseEvent AppsInstalled(False, stopReason)
+                Exit Sub
+            End If
+            Dim failed As New List(Of String)
+            For Each apk As String In apks
+                Dim name As String = New IO.FileInfo(apk).Name
+                UpdateStatus("Installing '" & name & "' to the device...")
+                Dim result As String = Adb.ExecuteAdbCommand(Adb.FormAdbCommand("install """ & apk & """"))
+                UpdateTextBox(result)
+                If Not result.Contains("Success") Then failed.Add(name)
+            Next
+            If failed.Count = 0 Then
+                RaiseEvent AppsInstalled(True, "")
+            Else
+                RaiseEvent AppsInstalled(False, "These apps were not installed: " & String.Join(", ", failed))
+            End If
+        Catch ex As Exception
+            RaiseEvent AppsInstalled(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub InstallAPKs_AppsInstalled(ByVal successful As Boolean, ByVal message As String) Handles Me.AppsInstalled
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Boolean, String)(AddressOf InstallAPKs_AppsInstalled), successful, message)
+        Else
+            If successful Then
+                MessageBox.Show("Apps installed successfully!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                StatusForm.Close()
+                UpdateTextBox("Apps installed successfully!")
+            Else
+                MessageBox.Show("Apps installed unsuccessfully! Check the output for more info.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                StatusForm.Close()
+                UpdateTextBox("Apps installed unsuccessfully!")
+                UpdateTextBox(message)
+            End If
+            quitWait = False
+        End If
+    End Sub
+
+    Private Sub btnUninstallApk_Click(sender As System.Object, e As System.EventArgs) Handles btnUninstallApk.Click
+        If android.ConnectedDevices.Count = 0 Then
+            MessageBox.Show("Please connect a device first.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            Exit Sub
+        End If
+        strAndroidSerial = android.ConnectedDevices(0)
+        device = android.GetConnectedDevice(strAndroidSerial)
+        If device.State <> DeviceState.ONLINE Then
+            MessageBox.Show("Your device must be booted into Android OS before uninstalling apps. Please reboot your device and try again.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            Exit Sub
+        End If
+        Dim chooseApps As New ChooseItemDialog
+        With chooseApps
+            .Description = "Choose apps you want to uninstall:"
+            .Mode = ChooseItemDialog.DialogMode.User
+            .Items = Adb.ExecuteAdbCommand(Adb.FormAdbCommand("shell ""pm list packages"""))
+        End With
+        If chooseApps.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim t As New Threading.Thread(AddressOf UninstallAPKs)
+            t.Start(chooseApps.ChosenItem)
+            StatusForm.Text = "Uninstalling APKs..."
+            StatusForm.ShowDialog(Me)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Uninstalls each chosen package with adb uninstall; the message names those that failed.
+    ''' </summary>
+    Public Sub UninstallAPKs(ByVal packages() As String)
+        Try
+            Dim failed As New List(Of String)
+            For Each package As String In packages
+                UpdateStatus("Uninstalling '" & package & "'...")
+                Dim result As String = Adb.ExecuteAdbCommand(Adb.FormAdbCommand("uninstall " & package))
+                UpdateTextBox(result)
+                If Not result.Contains("Success") Then failed.Add(package)
+            Next
+            If failed.Count = 0 Then
+                RaiseEvent UninstallFinished(True, "")
+            Else
+                RaiseEvent UninstallFinished(False, "These apps were not uninstalled: " & String.Join(", ", failed))
+            End If
+        Catch ex As Exception
+            RaiseEvent UninstallFinished(False, ex.Message)
+        End Try
+    End Sub
+
+    Public Sub UninstallAPKs_UninstallFinished(ByVal successful As Boolean, ByVal message As String) Handles Me.UninstallFinished
+        If Me.InvokeRequired Then
+            Me.Invoke(New Action(Of Boolean, String)(AddressOf UninstallAPKs_UninstallFinished), successful, message)
+        Else
+            If successful Then
+                MessageBox.Show("Apps uninstalled successfully!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
+                StatusForm.Close()
+                UpdateTextBox("Apps uninstalled successfully!")
+            Else
+                MessageBox.Show("Apps uninstalled unsuccessfully! Check the output for more info.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
+                StatusForm.Close()
+                UpdateTextBox("Apps uninstalled unsuccessfully!")
+                UpdateTextBox(message)
+            End If
+        End If
+    End Sub
+
     Private Sub btnBackupApps_Click(sender As System.Object, e As System.EventArgs) Handles btnBackupApps.Click
         If android.ConnectedDevices.Count = 0 Then
             MessageBox.Show("Please connect a device first.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)

@@ -96,19 +96,23 @@ Friend Module Ui
         Public ReadOnly Press As String
         Public ReadOnly Fill As String
         Public ReadOnly Check As String()
+        Public ReadOnly Pick As String()
 
-        Public Sub New(ByVal find As String, ByVal press As String, Optional ByVal fill As String = Nothing, Optional ByVal check As String() = Nothing)
+        Public Sub New(ByVal find As String, ByVal press As String, Optional ByVal fill As String = Nothing, Optional ByVal check As String() = Nothing,
+                       Optional ByVal pick As String() = Nothing)
             Me.Find = find
             Me.Press = press
             Me.Fill = fill
             Me.Check = If(check, {})
+            Me.Pick = If(pick, {})
         End Sub
     End Class
 
     ''' <summary>
     ''' Runs action on a thread of its own, as a click or its worker runs, while the replies answer
     ''' in turn the windows that it opens: each waits for a dialog whose text holds Find, puts Fill in
-    ''' its text box when given, checks the boxes named in Check and presses its button Press.
+    ''' its text box when given, checks the boxes named in Check, picks the list items named in Pick
+    ''' and presses its button Press.
     ''' Returns the texts of the dialogs answered; a message box that no reply expects fails the
     ''' test.
     ''' </summary>
@@ -127,10 +131,9 @@ Friend Module Ui
         worker.Start()
         Dim deadline As Date = Now.AddSeconds(60)
         Dim answered As Integer = 0
-        Dim pressed As New HashSet(Of Form)
         While worker.IsAlive OrElse answered < replies.Length
             If Now > deadline Then Throw New TimeoutException("Still waiting after the dialogs " & String.Join(" | ", seen))
-            Dim unexpected As String = OnUI(Function() AnswerOne(replies, answered, seen, pressed))
+            Dim unexpected As String = OnUI(Function() AnswerOne(replies, answered, seen))
             If unexpected IsNot Nothing Then Throw New Xunit.Sdk.XunitException("Unexpected dialog: " & unexpected & " after " & String.Join(" | ", seen))
             If Not worker.IsAlive AndAlso answered < replies.Length AndAlso Not OnUI(Function() OpenDialogs().Any()) Then
                 Throw New Xunit.Sdk.XunitException("No dialog holds '" & replies(answered).Find & "'; dialogs: " & String.Join(" | ", seen))
@@ -145,8 +148,8 @@ Friend Module Ui
         Return Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal).ToList()
     End Function
 
-    Private Function AnswerOne(ByVal replies() As Reply, ByRef answered As Integer, ByVal seen As List(Of String), ByVal pressed As HashSet(Of Form)) As String
-        For Each dialog As Form In OpenDialogs().Where(Function(f) Not pressed.Contains(f))
+    Private Function AnswerOne(ByVal replies() As Reply, ByRef answered As Integer, ByVal seen As List(Of String)) As String
+        For Each dialog As Form In OpenDialogs()
             Dim text As String = TextOf(dialog)
             If answered < replies.Length AndAlso text.Contains(replies(answered).Find) Then
                 Dim reply As Reply = replies(answered)
@@ -159,10 +162,14 @@ Friend Module Ui
                 For Each checkBox As CheckBox In Descendants(dialog).OfType(Of CheckBox)().Where(Function(c) reply.Check.Contains(c.Text))
                     checkBox.Checked = True
                 Next
+                For Each item As ListViewItem In Descendants(dialog).OfType(Of ListView)().SelectMany(Function(l) l.Items.Cast(Of ListViewItem)()).Where(Function(i) reply.Pick.Contains(i.Text))
+                    item.Selected = True
+                    item.Checked = True
+                Next
                 Dim button As Button = Descendants(dialog).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = reply.Press)
                 If button Is Nothing Then Return text & " (no button '" & reply.Press & "')"
-                ' Posted rather than called, since the press may open a dialog of its own.
-                pressed.Add(dialog)
+                ' Posted rather than called, since the press may open a dialog of its own; it runs
+                ' before the next look at the open dialogs, which is queued after it.
                 dialog.BeginInvoke(New Action(AddressOf button.PerformClick))
                 Return Nothing
             End If
