@@ -533,7 +533,7 @@ WatchTheVideoReviewToolStripMenuItem.Click
             End If
 
             ' The single space keeps "d" and "-f" apart when no framework is used: d -f "a.apk"
-            ' "out" versus d --frame-path "C:\fw" -f "a.apk" "out".
+            ' -o "out" versus d --frame-path "C:\fw" -f "a.apk" -o "out".
             Dim applyFrame As String = " "
             If My.Settings.UseFrameworkForUnpackRepack Then applyFrame = " --frame-path """ &
                 My.Settings.FrameworkLocation & """"
@@ -544,7 +544,7 @@ WatchTheVideoReviewToolStripMenuItem.Click
             With unpackResult.StartInfo
                 .FileName = "java"
                 .Arguments = "-jar """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\apktool.jar"" d" & _
-                    applyFrame & " -f """ & strAPK & """ """ & item.SubItems(1).Text & """"
+                    applyFrame & " -f """ & strAPK & """ -o """ & item.SubItems(1).Text & """"
                 .CreateNoWindow = True
                 .UseShellExecute = False
                 .RedirectStandardOutput = True
@@ -555,7 +555,7 @@ WatchTheVideoReviewToolStripMenuItem.Click
             ' pulled copy is not deleted while still in use.
             unpackResult.WaitForExit()
             'Let's remove the temporary files
-            If item.SubItems(2).Text = "True" Then
+            If item.SubItems(2).Text = "true" Then
                 ' Removes the pulled copy once apktool has finished with it.
                 If FileIO.FileSystem.FileExists(strAPK) Then FileIO.FileSystem.DeleteFile(strAPK)
             End If
@@ -618,7 +618,7 @@ WatchTheVideoReviewToolStripMenuItem.Click
                 .Arguments = "-jar """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\apktool.jar"" " &
                     "b -a """ & AppDataPath & _
                             "\Android Ultimate Toolbox Pro\binaries\aapt.exe"" """ & _
-                            destAPK & """ """ & dir & """"
+                            destAPK & """ -o """ & dir & """"
                 .CreateNoWindow = True
             End With
 
@@ -627,7 +627,11 @@ WatchTheVideoReviewToolStripMenuItem.Click
             repackApk.WaitForExit()
 
             'Let's sign the APK if the user decided to.
-            If My.Settings.SignAfterRepack Then SignAPK({dir})
+            ' The signed copy is the one installed below, since the unsigned one may be deleted.
+            If My.Settings.SignAfterRepack Then
+                SignAPK({dir})
+                dir = dir.Remove(dir.Length - 4, 4) & "_signed.apk"
+            End If
 
             ' The subitem text is converted to Boolean here, so it must read "True" or "False" in
             ' any letter case; any other text throws InvalidCastException, which nothing in this

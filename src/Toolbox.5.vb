@@ -260,7 +260,7 @@ Partial Public Class Toolbox
             If APILevel = 0 Then
                 Dim bpp As New Process
                 With bpp.StartInfo
-                    .FileName = """" & binPath & "aapt.exe"""
+                    .FileName = binPath & "aapt.exe"
                     .Arguments = "dump badging """ & ap & """"
                     .UseShellExecute = False
                     .RedirectStandardOutput = True
@@ -290,7 +290,7 @@ Partial Public Class Toolbox
                 .FileName = "java"
                 ' -a takes the API level found above; -d is added only when a framework folder is
                 ' set.
-                .Arguments = "-jar """ & binPath & "baksmali.jar"" -a " & APILevel & " -x" & frml & " -o """ & tempLocation & """ """ & o & """"
+                .Arguments = "-jar """ & binPath & "baksmali.jar"" x -a " & APILevel & frml & " -o """ & tempLocation & """ """ & o & """"
                 .UseShellExecute = False
                 .CreateNoWindow = True
             End With
@@ -305,7 +305,7 @@ Partial Public Class Toolbox
                 ' smali writes every file's output to the same classes.dex under tempPath, so that
                 ' file is deleted after each archive is saved; otherwise a run that produced
                 ' nothing would let the previous file's dex be packed into this one.
-                .Arguments = "-jar """ & binPath & "smali.jar"" -o """ & tempPath & "classes.dex"" """ & tempLocation & """"
+                .Arguments = "-jar """ & binPath & "smali.jar"" a -o """ & tempPath & "classes.dex"" """ & tempLocation & """"
                 .UseShellExecute = False
                 .CreateNoWindow = True
             End With
@@ -373,7 +373,7 @@ Partial Public Class Toolbox
             With p.StartInfo
                 .FileName = "java"
                 ' Unlike the APK pass, no -a API level is passed for jars.
-                .Arguments = "-jar """ & binPath & "baksmali.jar"" -x" & frml & " -o """ & tempLocation & """ """ & o & """"
+                .Arguments = "-jar """ & binPath & "baksmali.jar"" x" & frml & " -o """ & tempLocation & """ """ & o & """"
                 .UseShellExecute = False
                 .CreateNoWindow = True
             End With
@@ -385,7 +385,7 @@ Partial Public Class Toolbox
 
             With p1.StartInfo
                 .FileName = "java"
-                .Arguments = "-jar """ & binPath & "smali.jar"" -o """ & tempPath & "classes.dex"" """ & tempLocation & """"
+                .Arguments = "-jar """ & binPath & "smali.jar"" a -o """ & tempPath & "classes.dex"" """ & tempLocation & """"
                 .UseShellExecute = False
                 .CreateNoWindow = True
             End With
@@ -450,7 +450,7 @@ Partial Public Class Toolbox
                 Else ' the user selected No and there'se no devices connected
                     If android.ConnectedDevices.Count = 0 Then
                         UpdateTextBox("No devices connected.")
-                        RaiseEvent UpdateStarted(False, DeodexMode.Device)
+                        RaiseEvent DeodexFinished(False, DeodexMode.Device)
                         Exit Sub
                     End If
                 End If
@@ -487,7 +487,7 @@ Partial Public Class Toolbox
 
                 If deodexSystemApp = True Then
 
-                    Dim adbCmd As AdbCommand = Adb.FormAdbCommand("pull /system/app """ & tempDir & "device\systemapp")
+                    Dim adbCmd As AdbCommand = Adb.FormAdbCommand("pull /system/app """ & tempDir & "device\systemapp""")
 
                     If Directory.Exists(tempDir & "device\systemapp") Then Directory.Delete(tempDir & "device\systemapp")
                     Directory.CreateDirectory(tempDir & "device\systemapp")
@@ -509,7 +509,7 @@ Partial Public Class Toolbox
                 End If
 
                 If deodexSystemFramework = True Then
-                    Dim adbCmd As AdbCommand = Adb.FormAdbCommand("pull /system/framework """ & tempDir & "device\systemframework")
+                    Dim adbCmd As AdbCommand = Adb.FormAdbCommand("pull /system/framework """ & tempDir & "device\systemframework""")
 
                     If FileSystem.DirectoryExists(tempDir & "device\systemframework") Then Directory.Delete(tempDir & "device\systemframework")
                     FileSystem.CreateDirectory(tempDir & "device\systemframework")

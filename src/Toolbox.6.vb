@@ -265,8 +265,7 @@ Partial Public Class Toolbox
             Dim binPath As String = AppDataPath & "\Android Ultimate Toolbox Pro\binaries\"
             Dim ZipAlignProcess As New Process
             With ZipAlignProcess.StartInfo
-                ' Quoted because the AppData path can contain spaces.
-                .FileName = """" & binPath & "zipalign"""
+                .FileName = binPath & "zipalign"
                 ' -f overwrites a leftover .tmp from an earlier run; 4 is the byte alignment.
                 .Arguments = "-f 4 """ & filename & """ """ & outputfile & """"
                 .UseShellExecute = False

@@ -85,6 +85,17 @@ Friend Module Ui
     End Function
 
     ''' <summary>
+    ''' Waits until a job that goes on after its dialogs close has done what the condition sees.
+    ''' </summary>
+    Public Sub WaitUntil(ByVal condition As Func(Of Boolean))
+        Dim deadline As Date = Now.AddSeconds(60)
+        Do Until condition()
+            If Now > deadline Then Throw New TimeoutException("The job did not finish.")
+            Thread.Sleep(100)
+        Loop
+    End Sub
+
+    ''' <summary>
     ''' The output box's text, read on the UI thread.
     ''' </summary>
     Public Function Output(ByVal box As Toolbox) As String
@@ -156,8 +167,16 @@ Friend Module Ui
                 answered += 1
                 seen.Add(text)
                 If reply.Fill IsNot Nothing Then
-                    Dim box As Control = Descendants(dialog).First(Function(c) TypeOf c Is TextBox OrElse (TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown))
-                    box.Text = reply.Fill
+                    ' A folder browser's tree knows its dialog, which takes the folder; other
+                    ' dialogs take the text in a text box.
+                    Dim tree As TreeView = Descendants(dialog).OfType(Of TreeView)().FirstOrDefault()
+                    Dim owner As FieldInfo = If(tree Is Nothing, Nothing, tree.GetType().GetField("parentDialog", BindingFlags.NonPublic Or BindingFlags.Instance))
+                    If owner IsNot Nothing Then
+                        CType(owner.GetValue(tree), FolderBrowserDialog).SelectedPath = reply.Fill
+                    Else
+                        Dim box As Control = Descendants(dialog).First(Function(c) TypeOf c Is TextBox OrElse (TypeOf c Is ComboBox AndAlso CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown))
+                        box.Text = reply.Fill
+                    End If
                 End If
                 For Each checkBox As CheckBox In Descendants(dialog).OfType(Of CheckBox)().Where(Function(c) reply.Check.Contains(c.Text))
                     checkBox.Checked = True
@@ -166,10 +185,15 @@ Friend Module Ui
                     item.Selected = True
                     item.Checked = True
                 Next
+                ' Posted rather than called, since the press may open a dialog of its own; it runs
+                ' before the next look at the open dialogs, which is queued after it. With no
+                ' button to press, the window is closed as its title bar would.
+                If reply.Press Is Nothing Then
+                    dialog.BeginInvoke(New Action(AddressOf dialog.Close))
+                    Return Nothing
+                End If
                 Dim button As Button = Descendants(dialog).OfType(Of Button)().FirstOrDefault(Function(b) b.Text.Replace("&", "") = reply.Press)
                 If button Is Nothing Then Return text & " (no button '" & reply.Press & "')"
-                ' Posted rather than called, since the press may open a dialog of its own; it runs
-                ' before the next look at the open dialogs, which is queued after it.
                 dialog.BeginInvoke(New Action(AddressOf button.PerformClick))
                 Return Nothing
             End If
