@@ -181,9 +181,9 @@ Friend Module Ui
                 For Each checkBox As CheckBox In Descendants(dialog).OfType(Of CheckBox)().Where(Function(c) reply.Check.Contains(c.Text))
                     checkBox.Checked = True
                 Next
-                For Each item As ListViewItem In Descendants(dialog).OfType(Of ListView)().SelectMany(Function(l) l.Items.Cast(Of ListViewItem)()).Where(Function(i) reply.Pick.Contains(i.Text))
-                    item.Selected = True
-                    item.Checked = True
+                For Each item As ListViewItem In Descendants(dialog).OfType(Of ListView)().SelectMany(Function(l) l.Items.Cast(Of ListViewItem)()).Where(Function(i) reply.Pick.Length > 0)
+                    item.Selected = reply.Pick.Contains(item.Text)
+                    item.Checked = item.Selected
                 Next
                 ' Posted rather than called, since the press may open a dialog of its own; it runs
                 ' before the next look at the open dialogs, which is queued after it. With no
