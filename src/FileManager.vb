@@ -797,7 +797,7 @@ Public Class FileManager
         End If
 
         Dim pullThread As New Threading.Thread(AddressOf PullFile)
-        Dim command_pull As AdbCommand = Adb.FormAdbCommand("pull """ & hdrPhoneDir.Text & lvwPhoneDirectories.SelectedItems(0).Text & """ """ & hdrDirectory.Text & lvwPhoneDirectories.SelectedItems(0).Text)
+        Dim command_pull As AdbCommand = Adb.FormAdbCommand("pull """ & hdrPhoneDir.Text & lvwPhoneDirectories.SelectedItems(0).Text & """ """ & hdrDirectory.Text & lvwPhoneDirectories.SelectedItems(0).Text & """")
         pullThread.Start(command_pull)
         StatusForm.Text = "Copying file to computer..."
         StatusForm.ShowDialog(Me)

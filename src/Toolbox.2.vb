@@ -12,6 +12,16 @@ Partial Public Class Toolbox
         updateZipCreator.ShowDialog(Me)
     End Sub
 
+    Private Sub btnFileManager_Click(sender As Object, e As EventArgs) Handles btnFileManager.Click
+        Dim fileManager As New FileManager
+        fileManager.ShowDialog(Me)
+    End Sub
+
+    Private Sub btnLogger_Click(sender As Object, e As EventArgs) Handles btnLogger.Click
+        Dim logger As New LoggerForm
+        logger.ShowDialog(Me)
+    End Sub
+
     ''' <summary>
     ''' Appends one line to the shared output log and can be called from any thread. Background
     ''' operations report their progress through this method, not by touching txtOutput directly.

@@ -5,7 +5,7 @@ Imports Android_Ultimate_Toolbox_Pro
 ''' </summary>
 Public Class RootAndIdentityTests
 
-    Private Shared Function Mode(ByVal file As String) As String
+    Friend Shared Function Mode(ByVal file As String) As String
         Dim stat As Process = Process.Start(New ProcessStartInfo("stat", "-c %a """ & file & """") With {.UseShellExecute = False, .RedirectStandardOutput = True})
         Dim text As String = stat.StandardOutput.ReadToEnd().Trim()
         stat.WaitForExit()

@@ -47,14 +47,36 @@ Friend Module Ui
         End SyncLock
     End Sub
 
+    ''' <summary>
+    ''' Runs f on the UI thread and waits for it, failing the test rather than hanging when a
+    ''' dialog that nothing answers holds the thread.
+    ''' </summary>
     Public Function OnUI(Of T)(ByVal f As Func(Of T)) As T
         Start()
-        Return DirectCast(marshal.Invoke(f), T)
+        If Not marshal.InvokeRequired Then Return f()
+        Dim result As T
+        Dim failure As Exception = Nothing
+        Dim caller As New Thread(Sub()
+                                     Try
+                                         result = DirectCast(marshal.Invoke(f), T)
+                                     Catch ex As Exception
+                                         failure = ex
+                                     End Try
+                                 End Sub)
+        caller.IsBackground = True
+        caller.Start()
+        If Not caller.Join(TimeSpan.FromSeconds(150)) Then
+            Throw New TimeoutException("The UI thread is held by a dialog: " & String.Join(" | ", OpenDialogs().Select(AddressOf TextOf)))
+        End If
+        If failure IsNot Nothing Then Throw New Exception(failure.Message, failure)
+        Return result
     End Function
 
     Public Sub OnUI(ByVal a As Action)
-        Start()
-        marshal.Invoke(a)
+        OnUI(Function()
+                 a()
+                 Return True
+             End Function)
     End Sub
 
     ''' <summary>
@@ -72,16 +94,28 @@ Friend Module Ui
     End Function
 
     ''' <summary>
-    ''' A fresh main window, shown, with fresh settings.
+    ''' A fresh main window, shown, with fresh settings; the windows of the test before are closed.
     ''' </summary>
     Public Function ShowToolbox() As Toolbox
         Settings()
         Return OnUI(Function()
+                        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                            form.Close()
+                        Next
                         If Android_Ultimate_Toolbox_Pro.My.MyProject.Forms.m_Toolbox IsNot Nothing Then Android_Ultimate_Toolbox_Pro.My.MyProject.Forms.Toolbox = Nothing
                         Dim box As Toolbox = Android_Ultimate_Toolbox_Pro.My.MyProject.Forms.Toolbox
                         box.Show()
                         Return box
                     End Function)
+    End Function
+
+    ''' <summary>
+    ''' Clicks a button that opens a window of its own and returns that window, left open.
+    ''' </summary>
+    Public Function Open(Of T As Form)(ByVal button As Button) As T
+        OnUI(Sub() button.BeginInvoke(New Action(AddressOf button.PerformClick)))
+        WaitUntil(Function() OnUI(Function() Application.OpenForms.OfType(Of T)().Any(Function(f) f.Visible)))
+        Return OnUI(Function() Application.OpenForms.OfType(Of T)().First())
     End Function
 
     ''' <summary>
@@ -122,8 +156,8 @@ Friend Module Ui
     ''' <summary>
     ''' Runs action on a thread of its own, as a click or its worker runs, while the replies answer
     ''' in turn the windows that it opens: each waits for a dialog whose text holds Find, puts Fill in
-    ''' its text box when given, checks the boxes named in Check, picks the list items named in Pick
-    ''' and presses its button Press.
+    ''' its text box when given, checks the boxes named in Check, picks the list items and choices
+    ''' named in Pick and presses its button Press.
     ''' Returns the texts of the dialogs answered; a message box that no reply expects fails the
     ''' test.
     ''' </summary>
@@ -140,7 +174,7 @@ Friend Module Ui
                                  End Sub)
         worker.IsBackground = True
         worker.Start()
-        Dim deadline As Date = Now.AddSeconds(60)
+        Dim deadline As Date = Now.AddSeconds(120)
         Dim answered As Integer = 0
         While worker.IsAlive OrElse answered < replies.Length
             If Now > deadline Then Throw New TimeoutException("Still waiting after the dialogs " & String.Join(" | ", seen))
@@ -184,6 +218,10 @@ Friend Module Ui
                 For Each item As ListViewItem In Descendants(dialog).OfType(Of ListView)().SelectMany(Function(l) l.Items.Cast(Of ListViewItem)()).Where(Function(i) reply.Pick.Length > 0)
                     item.Selected = reply.Pick.Contains(item.Text)
                     item.Checked = item.Selected
+                Next
+                For Each list As ComboBox In Descendants(dialog).OfType(Of ComboBox)().Where(Function(c) c.DropDownStyle = ComboBoxStyle.DropDownList)
+                    Dim choice As Object = list.Items.Cast(Of Object)().FirstOrDefault(Function(i) reply.Pick.Contains(i.ToString()))
+                    If choice IsNot Nothing Then list.SelectedItem = choice
                 Next
                 ' Posted rather than called, since the press may open a dialog of its own; it runs
                 ' before the next look at the open dialogs, which is queued after it. With no
