@@ -519,7 +519,7 @@ Public Class BackupManager
                 ' Boot and recovery images are staged in /tmp, not /sdcard, before flash_image
                 ' writes them.
                 AdbPushBoot = Adb.FormAdbCommand("push """ & BackupsPath & name & "\boot.img"" /tmp/boot.img")
-                AdbFlashBoot = Adb.FormAdbCommand("shell ""flash_image boot /tmp/boot.img")
+                AdbFlashBoot = Adb.FormAdbCommand("shell ""flash_image boot /tmp/boot.img""")
                 UpdateStatus("Copying boot.img to a temporary location...")
                 Adb.ExecuteAdbCommandNoReturn(AdbPushBoot)
                 UpdateStatus("Flashing boot.img...")
@@ -531,7 +531,7 @@ Public Class BackupManager
 
             If restoreRecovery Then
                 AdbPushRecovery = Adb.FormAdbCommand("push """ & BackupsPath & name & "\recovery.img"" /tmp/recovery.img")
-                AdbFlashRecovery = Adb.FormAdbCommand("shell ""flash_image recovery /tmp/recovery.img")
+                AdbFlashRecovery = Adb.FormAdbCommand("shell ""flash_image recovery /tmp/recovery.img""")
                 UpdateStatus("Copying recovery.img to a temporary location...")
                 Adb.ExecuteAdbCommandNoReturn(AdbPushRecovery)
                 UpdateStatus("Flashing recovery.img...")

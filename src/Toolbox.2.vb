@@ -22,6 +22,11 @@ Partial Public Class Toolbox
         logger.ShowDialog(Me)
     End Sub
 
+    Private Sub btnBackupManager_Click(sender As Object, e As EventArgs) Handles btnBackupManager.Click
+        Dim backupManager As New BackupManager
+        backupManager.ShowDialog(Me)
+    End Sub
+
     ''' <summary>
     ''' Appends one line to the shared output log and can be called from any thread. Background
     ''' operations report their progress through this method, not by touching txtOutput directly.

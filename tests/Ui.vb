@@ -189,6 +189,13 @@ Friend Module Ui
         Return seen
     End Function
 
+    ''' <summary>
+    ''' Answers dialogs that are open already, as a window shown by an earlier click.
+    ''' </summary>
+    Public Function Answer(ByVal ParamArray replies() As Reply) As List(Of String)
+        Return Answer(AddressOf Thread.MemoryBarrier, replies)
+    End Function
+
     Private Function OpenDialogs() As IEnumerable(Of Form)
         Return Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal).ToList()
     End Function
