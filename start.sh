@@ -1,7 +1,8 @@
 #!/bin/bash
 # Builds and starts the toolbox under Mono (under Xvfb when there is no display), with the stand-in
 # phone of stubs/Phone first on PATH. With --real-phone, this computer's adb and fastboot serve a
-# phone on USB instead. PHONE_DIR names the stand-in phone's folder (made on first start).
+# phone on USB instead. PHONE_DIR names the stand-in phone's folder (made on first start); View Help
+# opens the help file in xchm unless MONO_HELP_VIEWER names another viewer.
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 dotnet build "$here/src/AndroidUltimateToolboxPro.vbproj" -nologo -v q
@@ -12,6 +13,6 @@ if [ "${1:-}" != "--real-phone" ]; then
     [ -f "$PHONE_DIR/state" ] || mono "$here/stubs/Phone/bin/Phone.exe" init "$PHONE_DIR"
     export PATH="$here/stubs/Phone:$PATH"
 fi
-export MONO_IOMAP=all
+export MONO_IOMAP=all MONO_HELP_VIEWER="${MONO_HELP_VIEWER:-xchm}"
 app=("mono" "$here/src/bin/Debug/net48/AndroidUltimateToolboxPro.exe")
 if [ -n "${DISPLAY:-}" ]; then exec "${app[@]}"; else exec xvfb-run -a -s "-screen 0 1280x1024x24" "${app[@]}"; fi

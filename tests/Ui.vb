@@ -98,6 +98,13 @@ Friend Module Ui
     ''' </summary>
     Public Function ShowToolbox() As Toolbox
         Settings()
+        Return NewToolbox()
+    End Function
+
+    ''' <summary>
+    ''' A fresh main window, shown with the settings as they stand.
+    ''' </summary>
+    Public Function NewToolbox() As Toolbox
         Return OnUI(Function()
                         For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
                             form.Close()
@@ -176,11 +183,15 @@ Friend Module Ui
         worker.Start()
         Dim deadline As Date = Now.AddSeconds(120)
         Dim answered As Integer = 0
+        Dim idleSince As Date = Now
         While worker.IsAlive OrElse answered < replies.Length
             If Now > deadline Then Throw New TimeoutException("Still waiting after the dialogs " & String.Join(" | ", seen))
             Dim unexpected As String = OnUI(Function() AnswerOne(replies, answered, seen))
             If unexpected IsNot Nothing Then Throw New Xunit.Sdk.XunitException("Unexpected dialog: " & unexpected & " after " & String.Join(" | ", seen))
-            If Not worker.IsAlive AndAlso answered < replies.Length AndAlso Not OnUI(Function() OpenDialogs().Any()) Then
+            ' A job may open its next dialog from a thread of its own a little later.
+            If worker.IsAlive OrElse OnUI(Function() OpenDialogs().Any()) Then
+                idleSince = Now
+            ElseIf Now > idleSince.AddSeconds(10) Then
                 Throw New Xunit.Sdk.XunitException("No dialog holds '" & replies(answered).Find & "'; dialogs: " & String.Join(" | ", seen))
             End If
             Thread.Sleep(100)
