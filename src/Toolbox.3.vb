@@ -92,6 +92,24 @@ Partial Public Class Toolbox
         Return Nothing
     End Function
 
+    ''' <summary>
+    ''' Ends a job that the status window shows: tells how it went in a message box and the
+    ''' output, where a failure also gets its reason, and clears any abort request.
+    ''' </summary>
+    Private Sub ReportJob(ByVal successful As Boolean, ByVal message As String, ByVal doneText As String, ByVal failedText As String)
+        If successful Then
+            MessageBox.Show(doneText, Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            StatusForm.Close()
+            UpdateTextBox(doneText)
+        Else
+            MessageBox.Show(failedText & " Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            StatusForm.Close()
+            UpdateTextBox(failedText)
+            UpdateTextBox(message)
+        End If
+        quitWait = False
+    End Sub
+
 #Region "Flash Kernel"
 
     Private Sub btnFlashKernel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnFlashKernel.Click
@@ -635,19 +653,7 @@ Partial Public Class Toolbox
             Invoke(New Action(Of Boolean, String)(AddressOf FlashSplash_SplashFlashed), successful, message)
             Exit Sub
         End If
-
-        If successful = True Then
-            MessageBox.Show("Splash flashed successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            StatusForm.Close()
-            UpdateTextBox("Splash flashed successfully!")
-        Else
-            MessageBox.Show("Splash flashed unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            StatusForm.Close()
-            UpdateTextBox("Splash flashed unsuccessfully!")
-            UpdateTextBox(message)
-        End If
-        ' This clears any abort request so the next wait loop starts fresh.
-        quitWait = False
+        ReportJob(successful, message, "Splash flashed successfully!", "Splash flashed unsuccessfully!")
     End Sub
 
 #End Region
@@ -708,19 +714,7 @@ Partial Public Class Toolbox
             Invoke(New Action(Of Boolean, String)(AddressOf FlashUpdate_UpdateStarted), successful, message)
             Exit Sub
         End If
-
-        If successful = True Then
-            MessageBox.Show("Your device is rebooting into recovery, which will now install the update.", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            StatusForm.Close()
-            UpdateTextBox("Update flashing started successfully!")
-        Else
-            MessageBox.Show("Update flashing didn't start successfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            StatusForm.Close()
-            UpdateTextBox("Update flashing didn't start successfully!")
-            UpdateTextBox(message)
-        End If
-        ' This clears any abort request so the next wait loop starts fresh.
-        quitWait = False
+        ReportJob(successful, message, "Update sent! Your device is rebooting into recovery, which will now install it.", "Update flashing didn't start successfully!")
     End Sub
 
 #End Region
@@ -784,19 +778,7 @@ Partial Public Class Toolbox
             Invoke(New Action(Of Boolean, String)(AddressOf Wipe_WipeFinished), successful, message)
             Exit Sub
         End If
-
-        If successful = True Then
-            MessageBox.Show("Partitions wiped successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            StatusForm.Close()
-            UpdateTextBox("Partitions wiped successfully!")
-        Else
-            MessageBox.Show("Partitions wiped unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            StatusForm.Close()
-            UpdateTextBox("Partitions wiped unsuccessfully!")
-            UpdateTextBox(message)
-        End If
-        ' This clears any abort request so the next wait loop starts fresh.
-        quitWait = False
+        ReportJob(successful, message, "Partitions wiped successfully!", "Partitions wiped unsuccessfully!")
     End Sub
 
 #End Region
@@ -869,19 +851,7 @@ Partial Public Class Toolbox
             Invoke(New Action(Of Boolean, String)(AddressOf Reboot_PhoneRebooted), successful, message)
             Exit Sub
         End If
-
-        If successful = True Then
-            MessageBox.Show("Device rebooted successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            StatusForm.Close()
-            UpdateTextBox("Device rebooted successfully!")
-        Else
-            MessageBox.Show("Device rebooted unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            StatusForm.Close()
-            UpdateTextBox("Device rebooted unsuccessfully!")
-            UpdateTextBox(message)
-        End If
-        ' This clears any abort request so the next wait loop starts fresh.
-        quitWait = False
+        ReportJob(successful, message, "Device rebooted successfully!", "Device rebooted unsuccessfully!")
     End Sub
 
 #End Region

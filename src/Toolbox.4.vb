@@ -204,18 +204,7 @@ Partial Public Class Toolbox
             Invoke(New Action(Of Boolean, String)(AddressOf RootDevice_DeviceRooted), successful, message)
             Exit Sub
         End If
-
-        If successful Then
-            MessageBox.Show("Device rooted successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            StatusForm.Close()
-            UpdateTextBox("Device rooted successfully!")
-        Else
-            MessageBox.Show("Device rooted unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            StatusForm.Close()
-            UpdateTextBox("Device rooted unsuccessfully!")
-            UpdateTextBox(message)
-        End If
-        quitWait = False
+        ReportJob(successful, message, "Device rooted successfully!", "Device rooted unsuccessfully!")
     End Sub
 
     Private Sub btnUnrootYourDevice_Click(sender As Object, e As EventArgs) Handles btnUnrootYourDevice.Click
@@ -247,18 +236,7 @@ Partial Public Class Toolbox
             Invoke(New Action(Of Boolean, String)(AddressOf UnrootDevice_DeviceUnrooted), successful, message)
             Exit Sub
         End If
-
-        If successful Then
-            MessageBox.Show("Device unrooted successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
-            StatusForm.Close()
-            UpdateTextBox("Device unrooted successfully!")
-        Else
-            MessageBox.Show("Device unrooted unsuccessfully! Check the output for more info.", Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            StatusForm.Close()
-            UpdateTextBox("Device unrooted unsuccessfully!")
-            UpdateTextBox(message)
-        End If
-        quitWait = False
+        ReportJob(successful, message, "Device unrooted successfully!", "Device unrooted unsuccessfully!")
     End Sub
 
     'MD5

@@ -335,21 +335,11 @@ Partial Public Class Toolbox
     End Sub
 
     Public Sub InstallAPKs_AppsInstalled(ByVal successful As Boolean, ByVal message As String) Handles Me.AppsInstalled
-        If Me.InvokeRequired Then
-            Me.Invoke(New Action(Of Boolean, String)(AddressOf InstallAPKs_AppsInstalled), successful, message)
-        Else
-            If successful Then
-                MessageBox.Show("Apps installed successfully!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                StatusForm.Close()
-                UpdateTextBox("Apps installed successfully!")
-            Else
-                MessageBox.Show("Apps installed unsuccessfully! Check the output for more info.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-                StatusForm.Close()
-                UpdateTextBox("Apps installed unsuccessfully!")
-                UpdateTextBox(message)
-            End If
-            quitWait = False
+        If InvokeRequired Then
+            Invoke(New Action(Of Boolean, String)(AddressOf InstallAPKs_AppsInstalled), successful, message)
+            Exit Sub
         End If
+        ReportJob(successful, message, "Apps installed successfully!", "Apps installed unsuccessfully!")
     End Sub
 
     Private Sub btnUninstallApk_Click(sender As System.Object, e As System.EventArgs) Handles btnUninstallApk.Click
@@ -400,20 +390,11 @@ Partial Public Class Toolbox
     End Sub
 
     Public Sub UninstallAPKs_UninstallFinished(ByVal successful As Boolean, ByVal message As String) Handles Me.UninstallFinished
-        If Me.InvokeRequired Then
-            Me.Invoke(New Action(Of Boolean, String)(AddressOf UninstallAPKs_UninstallFinished), successful, message)
-        Else
-            If successful Then
-                MessageBox.Show("Apps uninstalled successfully!", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                StatusForm.Close()
-                UpdateTextBox("Apps uninstalled successfully!")
-            Else
-                MessageBox.Show("Apps uninstalled unsuccessfully! Check the output for more info.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-                StatusForm.Close()
-                UpdateTextBox("Apps uninstalled unsuccessfully!")
-                UpdateTextBox(message)
-            End If
+        If InvokeRequired Then
+            Invoke(New Action(Of Boolean, String)(AddressOf UninstallAPKs_UninstallFinished), successful, message)
+            Exit Sub
         End If
+        ReportJob(successful, message, "Apps uninstalled successfully!", "Apps uninstalled unsuccessfully!")
     End Sub
 
     Private Sub btnBackupApps_Click(sender As System.Object, e As System.EventArgs) Handles btnBackupApps.Click
