@@ -7,7 +7,7 @@ Public Class MenuAndSettingsTests
 
     Private Shared Function OpenSettings(ByVal box As Toolbox) As Settings
         OnUI(Sub() box.SettingsToolStripMenuItem.PerformClick())
-        Return OnUI(Function() Application.OpenForms.OfType(Of Settings)().First())
+        Return OnUI(Function() OpenForms().OfType(Of Settings)().First(Function(f) f.Visible))
     End Function
 
     <Fact>

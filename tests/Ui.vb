@@ -106,7 +106,7 @@ Friend Module Ui
     ''' </summary>
     Public Function NewToolbox() As Toolbox
         Return OnUI(Function()
-                        For Each form As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                        For Each form As Form In OpenForms()
                             form.Close()
                         Next
                         If Android_Ultimate_Toolbox_Pro.My.MyProject.Forms.m_Toolbox IsNot Nothing Then Android_Ultimate_Toolbox_Pro.My.MyProject.Forms.Toolbox = Nothing
@@ -121,8 +121,8 @@ Friend Module Ui
     ''' </summary>
     Public Function Open(Of T As Form)(ByVal button As Button) As T
         OnUI(Sub() button.BeginInvoke(New Action(AddressOf button.PerformClick)))
-        WaitUntil(Function() OnUI(Function() Application.OpenForms.OfType(Of T)().Any(Function(f) f.Visible)))
-        Return OnUI(Function() Application.OpenForms.OfType(Of T)().First())
+        WaitUntil(Function() OnUI(Function() OpenForms().OfType(Of T)().Any(Function(f) f.Visible)))
+        Return OnUI(Function() OpenForms().OfType(Of T)().First(Function(f) f.Visible))
     End Function
 
     ''' <summary>
@@ -207,8 +207,21 @@ Friend Module Ui
         Return Answer(AddressOf Thread.MemoryBarrier, replies)
     End Function
 
+    ''' <summary>
+    ''' The open windows; a job's thread may open one while they are read, so the read is retried.
+    ''' </summary>
+    Public Function OpenForms() As List(Of Form)
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form)().ToList()
+            Catch ex As InvalidOperationException
+                Thread.Sleep(10)
+            End Try
+        Loop
+    End Function
+
     Private Function OpenDialogs() As IEnumerable(Of Form)
-        Return Application.OpenForms.Cast(Of Form)().Where(Function(f) f.Visible AndAlso f.Modal).ToList()
+        Return OpenForms().Where(Function(f) f.Visible AndAlso f.Modal).ToList()
     End Function
 
     Private Function AnswerOne(ByVal replies() As Reply, ByRef answered As Integer, ByVal seen As List(Of String)) As String
