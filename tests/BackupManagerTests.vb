@@ -4,8 +4,24 @@ Imports Android_Ultimate_Toolbox_Pro
 ''' The backup manager, opened by its button: new backup, restore, remove and rename.
 ''' </summary>
 Public Class BackupManagerTests
+    Implements IDisposable
 
     Private Shared ReadOnly BackupsPath As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), "Android Ultimate Toolbox Pro", "backups")
+    Private ReadOnly names As New List(Of String)
+
+    ''' <summary>
+    ''' A backup name for this test, whose folder goes when the test ends.
+    ''' </summary>
+    Private Function NewName() As String
+        names.Add("backup-" & Guid.NewGuid().ToString("N"))
+        Return names.Last()
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each name As String In names.Where(Function(n) Directory.Exists(Path.Combine(BackupsPath, n)))
+            Directory.Delete(Path.Combine(BackupsPath, name), True)
+        Next
+    End Sub
 
     Private Shared Function Tar(ByVal arguments As String) As String
         Dim p As Process = Process.Start(New ProcessStartInfo("tar", arguments) With {.UseShellExecute = False, .RedirectStandardOutput = True})
@@ -17,8 +33,8 @@ Public Class BackupManagerTests
     ''' <summary>
     ''' A backup folder of the manager's own layout, named afresh for the test.
     ''' </summary>
-    Private Shared Function NewBackup() As String
-        Dim name As String = "backup-" & Guid.NewGuid().ToString("N")
+    Private Function NewBackup() As String
+        Dim name As String = NewName()
         Directory.CreateDirectory(Path.Combine(BackupsPath, name))
         Return name
     End Function
@@ -36,7 +52,7 @@ Public Class BackupManagerTests
             File.WriteAllText(phone.Host("/data/data/com.example.one/notes.db"), "db")
             File.WriteAllText(phone.Host("/cache/last.log"), "log")
             File.WriteAllText(phone.Host("/mnt/secure/asec/app.asec"), "secure")
-            Dim name As String = "backup-" & Guid.NewGuid().ToString("N")
+            Dim name As String = NewName()
             Dim manager As BackupManager = OpenManager()
             Answer(Sub() OnUI(Sub() manager.btnNewBackup.PerformClick()),
                    New Reply("Select partitions to backup", "Check all"),
@@ -107,7 +123,7 @@ Public Class BackupManagerTests
     Public Sub RenameRefusesANameInUseThenRenames()
         Dim name As String = NewBackup()
         Dim taken As String = NewBackup()
-        Dim renamed As String = "renamed-" & Guid.NewGuid().ToString("N")
+        Dim renamed As String = NewName()
         Dim manager As BackupManager = OpenManager()
         Answer(
                New Reply("Backup manager", "Rename backup", pick:={name}),
