@@ -235,13 +235,10 @@ Public Class Phone
 
     Public Sub Adb(ByVal args As List(Of String))
         Dim wanted As String = Nothing
-        While args.Count > 0 AndAlso {"-s", "-d", "-e"}.Contains(args(0))
-            If args(0) = "-s" Then
-                wanted = args(1)
-                args.RemoveAt(0)
-            End If
-            args.RemoveAt(0)
-        End While
+        If args.Count > 1 AndAlso args(0) = "-s" Then
+            wanted = args(1)
+            args.RemoveRange(0, 2)
+        End If
         If args.Count = 0 Then Throw New PhoneException("adb: no command given")
         Dim command As String = args(0)
         args.RemoveAt(0)
@@ -496,8 +493,6 @@ Public Class Phone
                 ErasePartition("cache")
             Case "reboot"
                 State = "device"
-            Case "reboot-bootloader"
-                State = "bootloader"
             Case "oem"
                 If args.Count < 2 OrElse (args(1) <> "lock" AndAlso args(1) <> "unlock") Then Throw New PhoneException("FAILED (remote: unknown command)")
                 If args(1) = "lock" Then
