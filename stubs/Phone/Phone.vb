@@ -57,10 +57,7 @@ Public Class Phone
     ''' </summary>
     Public Shared Sub Init(ByVal folder As String)
         Dim fs As String = Path.Combine(folder, "fs")
-        For Each d As String In {"system/app", "system/bin", "system/xbin", "system/framework", "data/app", "data/data", "data/local/tmp",
-                                 "sdcard", "cache/recovery", "mnt/secure/asec", "tmp"}
-            Directory.CreateDirectory(Path.Combine(fs, d))
-        Next
+        MakeFolders(fs)
         File.WriteAllText(Path.Combine(fs, "system/build.prop"),
                           "# stand-in phone" & vbLf & "ro.build.display.id=STANDIN.001" & vbLf & "ro.build.version.sdk=10" & vbLf &
                           "ro.build.version.release=2.3.7" & vbLf & "ro.product.model=Stand-in Phone" & vbLf &
@@ -78,6 +75,16 @@ Public Class Phone
                           "I/ActivityManager(  61): Start proc com.android.launcher" & vbLf & "D/dalvikvm(  61): GC_CONCURRENT freed 512K" & vbLf)
         File.WriteAllText(Path.Combine(folder, "kmsg"),
                           "<5>[    0.000000] Linux version 2.6.35 (stand-in)" & vbLf & "<6>[    1.200000] mmc0: new high speed SD card" & vbLf)
+    End Sub
+
+    ''' <summary>
+    ''' Makes the folders that a booted phone has, as Android's init does after a wipe.
+    ''' </summary>
+    Private Shared Sub MakeFolders(ByVal fs As String)
+        For Each d As String In {"system/app", "system/bin", "system/xbin", "system/framework", "data/app", "data/data", "data/local/tmp",
+                                 "sdcard", "cache/recovery", "mnt/secure/asec", "tmp"}
+            Directory.CreateDirectory(Path.Combine(fs, d))
+        Next
     End Sub
 
 #Region "State"
@@ -99,6 +106,7 @@ Public Class Phone
             File.WriteAllText(Path.Combine(folder, "state"), value)
             ' A boot mounts every partition as it was built, /system read-only.
             File.WriteAllText(Path.Combine(folder, "remounted"), "")
+            MakeFolders(Root)
         End Set
     End Property
 
