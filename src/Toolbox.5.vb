@@ -64,7 +64,9 @@ Partial Public Class Toolbox
             .Message = "Do you want to get the needed framework dependencies?"
             .DialogIcon = System.Drawing.SystemIcons.Question.ToBitmap
         End With
-        If d2.ShowDialog = Windows.Forms.DialogResult.Yes Then
+        ' Asked on the UI thread, as SetupFramework asks, since under Mono the status window that
+        ' the caller shows meanwhile disables a dialog of another thread.
+        If Invoke(New Func(Of DialogResult)(AddressOf d2.ShowDialog)) = Windows.Forms.DialogResult.Yes Then
             If My.Settings.WaitForDevice = True Then ' User wants to wait a device
                 UpdateStatus("Waiting for device... (pres 'Esc' to quit)")
                 ' Polls with no pause; only a connected device or the shared quitWait flag ends
