@@ -428,7 +428,8 @@ Partial Public Class Toolbox
 
     Public Sub Deodex(ByVal mode As DeodexMode)
         ' Check if user has a custom framework set...
-        If My.Settings.FrameworkLocation = "" AndAlso MessageBox.Show("You haven't set up the custom framework destination yet. Do you want to do that now?", Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
+        ' (asked on the UI thread, as in AskForDependencies)
+        If My.Settings.FrameworkLocation = "" AndAlso Invoke(New Func(Of DialogResult)(Function() MessageBox.Show("You haven't set up the custom framework destination yet. Do you want to do that now?", Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1))) = Windows.Forms.DialogResult.Yes Then
             GetFramework("toolbox")
         End If
         Select Case mode
