@@ -183,8 +183,8 @@ Public Class FileManager
             Next
             ' The trailing "\" is needed because every path is built as header plus item name.
             ' Example: "C:\Users" becomes "C:\Users\", and opening "Docs" then gives
-            ' "C:\Users\Docs".
-            If Not root.EndsWith("\") Then root = root + "\"
+            ' "C:\Users\Docs". Under Mono the drive root "/" already ends in a separator.
+            If Not root.EndsWith("\") AndAlso Not root.EndsWith("/") Then root = root + "\"
             hdrDirectory.Text = root
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
@@ -222,7 +222,7 @@ Public Class FileManager
         If size = 0 Then
             MessageBox.Show("You can't go higher than this.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
-        ElseIf hdrDirectory.Text(hdrDirectory.Text.Length - 2) = ":" Then
+        ElseIf New IO.DirectoryInfo(hdrDirectory.Text).Parent Is Nothing Then ' a drive root, "C:\" or "/"
             Dim di As IO.DriveInfo
             Dim item As ListViewItem
             lvwComputerDirectories.Items.Clear()

@@ -74,6 +74,17 @@ Public Class FileManagerAndLoggerTests
             Assert.Equal({"Old"}, Names(fm.lvwComputerDirectories))
             OnUI(Sub() Raise(fm.picUp_Computer, "OnClick"))
             Assert.Equal({"Docs"}, Names(fm.lvwComputerDirectories))
+
+            ' The drive root "/" opens a folder below it, and up leads back to the drive list.
+            Answer(Sub() OnUI(Sub()
+                                  fm.GetComputerItems("/")
+                                  fm.lvwComputerDirectories.Items(Names(fm.lvwComputerDirectories).IndexOf("tmp")).Selected = True
+                                  Raise(fm.lvwComputerDirectories, "OnItemActivate")
+                                  Raise(fm.picUp_Computer, "OnClick")
+                                  Raise(fm.picUp_Computer, "OnClick")
+                              End Sub))
+            Assert.Equal("", OnUI(Function() fm.hdrDirectory.Text))
+            Assert.Equal({"/"}, Names(fm.lvwComputerDirectories))
         End Using
     End Sub
 
