@@ -224,10 +224,16 @@ Friend Module Ui
         Return OpenForms().Where(Function(f) f.Visible AndAlso f.Modal).ToList()
     End Function
 
+    ''' <summary>
+    ''' Mono's test of a window that another window's modal loop has disabled, which no user can answer.
+    ''' </summary>
+    Private ReadOnly IsEnabled As MethodInfo = GetType(Form).Assembly.GetType("System.Windows.Forms.XplatUI").GetMethod("IsEnabled", BindingFlags.NonPublic Or BindingFlags.Static)
+
     Private Function AnswerOne(ByVal replies() As Reply, ByRef answered As Integer, ByVal seen As List(Of String)) As String
         For Each dialog As Form In OpenDialogs()
             Dim text As String = TextOf(dialog)
             If answered < replies.Length AndAlso text.Contains(replies(answered).Find) Then
+                If Not CBool(IsEnabled.Invoke(Nothing, {dialog.Handle})) Then Return text & " (disabled, so a user cannot answer it)"
                 Dim reply As Reply = replies(answered)
                 answered += 1
                 seen.Add(text)
