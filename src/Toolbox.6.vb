@@ -156,9 +156,10 @@ Partial Public Class Toolbox
                 .Option1 = "Computer"
                 .Option2 = "Device"
             End With
+            framePath = ""
             Select Case locationDialog.ShowDialog(Me)
                 ' The Yes branch only records an existing folder in settings and leaves framePath
-                ' unchanged, so nothing is pulled.
+                ' empty, so nothing is pulled.
                 Case Windows.Forms.DialogResult.Yes
                     Dim frameworkFolderDialog As New FolderBrowserDialog
                     frameworkFolderDialog.Description = "Select the directory of the framework"

@@ -49,14 +49,22 @@ Public Class MenuAndSettingsTests
     End Sub
 
     <Fact>
-    Public Sub FrameworkLocationChosenOnTheComputerIsShownAndSaved()
-        Dim framework As String = ApkToolTests.NewFolder()
-        Dim window As Settings = OpenSettings(ShowToolbox())
-        Answer(Sub() OnUI(Sub() window.btnBrowseForFramework.PerformClick()),
-               New Reply("The framework is located on:", "Computer"),
-               New Reply("Select the directory of the framework", "OK", framework))
-        WaitUntil(Function() OnUI(Function() window.txtFrameworkLocation.Text) = framework)
-        Assert.Equal(framework, Android_Ultimate_Toolbox_Pro.My.MySettings.Default.FrameworkLocation)
+    Public Sub FrameworkLocationChosenOnTheComputerAfterOneFromTheDeviceIsShownAndSaved()
+        Using phone As New TestPhone
+            Dim pulled As String = ApkToolTests.NewFolder()
+            Dim framework As String = ApkToolTests.NewFolder()
+            Dim window As Settings = OpenSettings(ShowToolbox())
+            Answer(Sub() OnUI(Sub() window.btnBrowseForFramework.PerformClick()),
+                   New Reply("The framework is located on:", "Device"),
+                   New Reply("Select where should be the framework saved", "OK", pulled))
+            WaitUntil(Function() OnUI(Function() window.txtFrameworkLocation.Text) = pulled)
+            Answer(Sub() OnUI(Sub() window.btnBrowseForFramework.PerformClick()),
+                   New Reply("The framework is located on:", "Computer"),
+                   New Reply("Select the directory of the framework", "OK", framework))
+            WaitUntil(Function() OnUI(Function() window.txtFrameworkLocation.Text) = framework)
+            Assert.Equal(framework, Android_Ultimate_Toolbox_Pro.My.MySettings.Default.FrameworkLocation)
+            Assert.Empty(Directory.GetFileSystemEntries(framework))
+        End Using
     End Sub
 
     <Fact>
