@@ -327,7 +327,7 @@ Public Class UpdateCreator
             ' Partitions are mounted in the start block, before any extraction.
             startScript &= vbLf & "run_program(""/sbin/busybox"",""mount"",""/" & dinfo.Name & """);"
             installScript &= vbLf & "package_extract_dir(""" & dinfo.Name & """,""/" & dinfo.Name & """);"
-            postScript &= vbLf & "run_program(""/sbin/busybox"",""unmount"",""/" & dinfo.Name & """);"
+            postScript &= vbLf & "run_program(""/sbin/busybox"",""umount"",""/" & dinfo.Name & """);"
         Next
         ' Steps run in this order: mount, extract, symlinks, permissions, kernel, unmount.
         ' Symlinks and permissions need the extracted files in place. Unmounting comes last so

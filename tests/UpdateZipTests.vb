@@ -86,7 +86,7 @@ Public Class UpdateZipTests
         Assert.Contains("set_perm(0,0,0755,""/system/xbin/busybox"");", script)
         Assert.Contains("set_perm_recursive(0,0,0755,0644,""/system/media/sounds"");", script)
         Assert.Contains("write_raw_image(""/tmp/boot.img"",""boot"");", script)
-        Assert.Contains("run_program(""/sbin/busybox"",""unmount"",""/system"");", script)
+        Assert.Contains("run_program(""/sbin/busybox"",""umount"",""/system"");", script)
     End Sub
 
     <Fact>
