@@ -196,7 +196,8 @@ Public Class FileManager
     End Sub
 
     Private Sub lvwComputerDirectories_ItemActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwComputerDirectories.ItemActivate
-
+        ' Under Mono a double click beside an item's name raises ItemActivate with nothing selected.
+        If lvwComputerDirectories.SelectedItems.Count = 0 Then Exit Sub
         ' Drives and folders are both navigated. At the drive list the header is empty, so the
         ' drive root alone becomes the path.
         If lvwComputerDirectories.SelectedItems(0).Tag = "dir" Or lvwComputerDirectories.SelectedItems(0).Tag = "drive" Then
@@ -287,6 +288,7 @@ Public Class FileManager
     End Sub
 
     Private Sub lvwPhoneDirectories_ItemActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles lvwPhoneDirectories.ItemActivate
+        If lvwPhoneDirectories.SelectedItems.Count = 0 Then Exit Sub
         ' Only folders open on activation. Phone files have no action here.
         If lvwPhoneDirectories.SelectedItems(0).Tag = "dir" Then
             GetPhoneItems(hdrPhoneDir.Text + lvwPhoneDirectories.SelectedItems(0).Text)

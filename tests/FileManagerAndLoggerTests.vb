@@ -13,6 +13,22 @@ Public Class FileManagerAndLoggerTests
         control.GetType().GetMethod(onEvent, BindingFlags.NonPublic Or BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(control, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' A double click of the mouse on an item's name, or this far right of it, sent to the pane's
+    ''' items as Mono's X11 driver sends it: down, up, double-click down, up.
+    ''' </summary>
+    Private Shared Sub DoubleClick(ByVal list As ListView, ByVal name As String, Optional ByVal besideTheName As Integer = 0)
+        OnUI(Sub()
+                 Dim label As Drawing.Rectangle = list.Items.Cast(Of ListViewItem)().First(Function(i) i.Text = name).GetBounds(ItemBoundsPortion.Label)
+                 Dim x As Integer = label.Left + 2 + If(besideTheName = 0, 0, label.Width + besideTheName)
+                 Dim items As Control = CType(GetType(ListView).GetField("item_control", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(list), Control)
+                 Dim wndProc As MethodInfo = GetType(Control).GetMethod("WndProc", BindingFlags.NonPublic Or BindingFlags.Instance)
+                 For Each msg As Integer In {&H201, &H202, &H203, &H202}
+                     wndProc.Invoke(items, {Message.Create(items.Handle, msg, New IntPtr(If(msg = &H202, 0, 1)), New IntPtr(((label.Top + 3) << 16) Or x))})
+                 Next
+             End Sub)
+    End Sub
+
     Private Shared Function Names(ByVal list As ListView) As List(Of String)
         Return OnUI(Function() list.Items.Cast(Of ListViewItem)().Select(Function(i) i.Text).ToList())
     End Function
@@ -67,10 +83,11 @@ Public Class FileManagerAndLoggerTests
             OnUI(Sub() Raise(fm.picRefresh_Phone, "OnClick"))
             Assert.Contains("new.txt", Names(fm.lvwPhoneDirectories))
 
-            OnUI(Sub()
-                     fm.lvwComputerDirectories.Items(0).Selected = True
-                     Raise(fm.lvwComputerDirectories, "OnItemActivate")
-                 End Sub)
+            ' A double click beside a name hits no item, and nothing opens; one on the name opens it.
+            DoubleClick(fm.lvwPhoneDirectories, "new.txt", 40)
+            DoubleClick(fm.lvwComputerDirectories, "Docs", 40)
+            Assert.Equal({"Docs"}, Names(fm.lvwComputerDirectories))
+            DoubleClick(fm.lvwComputerDirectories, "Docs")
             Assert.Equal({"Old"}, Names(fm.lvwComputerDirectories))
             OnUI(Sub() Raise(fm.picUp_Computer, "OnClick"))
             Assert.Equal({"Docs"}, Names(fm.lvwComputerDirectories))
