@@ -1,11 +1,13 @@
 #!/bin/bash
-# Builds and starts the toolbox under Mono (under Xvfb when there is no display), with the stand-in
-# phone of stubs/Phone first on PATH. With --real-phone, this computer's adb and fastboot serve a
-# phone on USB instead. PHONE_DIR names the stand-in phone's folder (made on first start); View Help
-# opens the help file in xchm unless MONO_HELP_VIEWER names another viewer.
+# Builds the toolbox and the stand-in update site's setup.exe, then starts the toolbox under Mono
+# (under Xvfb when there is no display), with the stand-in phone of stubs/Phone first on PATH. With
+# --real-phone, this computer's adb and fastboot serve a phone on USB instead. PHONE_DIR names the
+# stand-in phone's folder (made on first start); View Help opens the help file in xchm unless
+# MONO_HELP_VIEWER names another viewer.
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 dotnet build "$here/src/AndroidUltimateToolboxPro.vbproj" -nologo -v q
+dotnet build "$here/stubs/UpdateSite/StandInSetup.vbproj" -nologo -v q
 export PATH="$here/setup/launchers:$PATH"
 if [ "${1:-}" != "--real-phone" ]; then
     dotnet build "$here/stubs/Phone/Phone.vbproj" -nologo -v q

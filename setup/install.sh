@@ -9,7 +9,7 @@ sudo=""
 
 $sudo apt-get update -qq
 DEBIAN_FRONTEND=noninteractive $sudo apt-get install -y -qq --no-install-recommends \
-    mono-complete xvfb xauth default-jre-headless zip openssl fp-utils xchm \
+    mono-complete xvfb xauth default-jre-headless zip openssl fp-utils xchm python3 \
     adb fastboot aapt zipalign signapk apktool libsmali-java android-framework-res > /dev/null
 
 appdata="${XDG_CONFIG_HOME:-$HOME/.config}/Android Ultimate Toolbox Pro"

@@ -392,7 +392,7 @@ Partial Public Class Toolbox
 
                 If My.Computer.FileSystem.FileExists(updateFilePath) Then My.Computer.FileSystem.DeleteFile(updateFilePath)
                 My.Computer.Network.DownloadFile(
-                    "https://updates.example/toolbox/version.txt",
+                    My.Settings.UpdateSite & "version.txt",
                     updateFilePath)
 
                 'Let's check if there's a new version available

@@ -19,7 +19,7 @@ Public Class UpdaterDownloader
             Me.Cursor = Cursors.WaitCursor
             Me.Refresh()
             If My.Computer.FileSystem.FileExists(setupPath) Then My.Computer.FileSystem.DeleteFile(setupPath)
-            My.Computer.Network.DownloadFile("https://updates.example/toolbox/setup.exe", setupPath)
+            My.Computer.Network.DownloadFile(My.Settings.UpdateSite & "setup.exe", setupPath)
             Process.Start(setupPath)
             Me.Close()
         Catch ex As Exception

@@ -18,4 +18,73 @@ Public Class StartTests
         Assert.Equal(35, shown.Buttons)
     End Sub
 
+    Private Shared ReadOnly ToolsFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Android Ultimate Toolbox Pro")
+
+    ''' <summary>
+    ''' Serves version.txt and the stand-in setup.exe with Python's http.server on a free port of
+    ''' 127.0.0.1, then starts the main window with the update check on and UpdateSite pointing there.
+    ''' </summary>
+    Private Shared Function StartWithUpdateSite(ByVal version As String) As Process
+        Dim site As String = ApkToolTests.NewFolder()
+        File.WriteAllText(Path.Combine(site, "version.txt"), version)
+        File.Copy(Path.Combine(RepoRoot, "stubs", "UpdateSite", "setup.exe"), Path.Combine(site, "setup.exe"))
+        Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        listener.Start()
+        Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
+        listener.Stop()
+        Dim server As Process = Process.Start(New ProcessStartInfo("python3", "-m http.server --bind 127.0.0.1 " & port & " --directory """ & site & """") With {
+                                                  .UseShellExecute = False, .RedirectStandardError = True})
+        WaitUntil(Function()
+                      Try
+                          Using client As New Net.Sockets.TcpClient("127.0.0.1", port)
+                              Return True
+                          End Using
+                      Catch ex As Net.Sockets.SocketException
+                          Return False
+                      End Try
+                  End Function)
+        For Each downloaded As String In {"version.txt", "setup.exe"}
+            File.Delete(Path.Combine(ToolsFolder, downloaded))
+        Next
+        Dim s As Android_Ultimate_Toolbox_Pro.My.MySettings = Settings()
+        s.AutoUpdateCheck = True
+        s.Item("UpdateSite") = "http://127.0.0.1:" & port & "/"
+        NewToolbox()
+        Return server
+    End Function
+
+    <Fact>
+    Public Sub ANewerVersionOnTheUpdateSiteIsOfferedAndItsSetupDownloadedAndStarted()
+        Using server As Process = StartWithUpdateSite("9.9.9.9")
+            Try
+                Dim setup As String = Path.Combine(ToolsFolder, "setup.exe")
+                Answer(Sub() WaitUntil(Function() File.Exists(setup) AndAlso Not OnUI(Function() OpenForms().OfType(Of UpdaterDownloader)().Any())),
+                       New Reply("Version 9.9.9.9 of Android Ultimate Toolbox Pro is available", "Download"))
+                Assert.Equal(File.ReadAllBytes(Path.Combine(RepoRoot, "stubs", "UpdateSite", "setup.exe")), File.ReadAllBytes(setup))
+            Finally
+                server.Kill()
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TheRunningVersionOnTheUpdateSiteOpensNoDialog()
+        Using server As Process = StartWithUpdateSite("1.0.0.0")
+            Try
+                ' The download makes the file at once and fills it when the answer has come.
+                Dim downloaded As New FileInfo(Path.Combine(ToolsFolder, "version.txt"))
+                Answer(Sub()
+                           WaitUntil(Function()
+                                         downloaded.Refresh()
+                                         Return downloaded.Exists AndAlso downloaded.Length > 0
+                                     End Function)
+                           Threading.Thread.Sleep(1000)
+                       End Sub)
+                Assert.Empty(OnUI(Function() OpenForms().OfType(Of UpdaterDownloader)().ToList()))
+            Finally
+                server.Kill()
+            End Try
+        End Using
+    End Sub
+
 End Class

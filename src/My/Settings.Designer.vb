@@ -187,6 +187,15 @@ Namespace My
                 Me("ZipalignAfterDeodex") = value
             End Set
         End Property
+        
+        <Global.System.Configuration.ApplicationScopedSettingAttribute(),  _
+         Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+         Global.System.Configuration.DefaultSettingValueAttribute("https://updates.example/toolbox/")>  _
+        Public ReadOnly Property UpdateSite() As String
+            Get
+                Return CType(Me("UpdateSite"),String)
+            End Get
+        End Property
     End Class
 End Namespace
 
