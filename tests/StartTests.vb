@@ -18,6 +18,11 @@ Public Class StartTests
         Assert.Equal(35, shown.Buttons)
     End Sub
 
+    ''' <summary>
+    ''' The stand-in setup.exe that the stand-in update site serves, built with the tests.
+    ''' </summary>
+    Private Shared ReadOnly ServedSetup As String = Path.Combine(RepoRoot, "stubs", "UpdateSite", "setup.exe")
+
     Private Shared ReadOnly ToolsFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Android Ultimate Toolbox Pro")
 
     ''' <summary>
@@ -27,7 +32,7 @@ Public Class StartTests
     Private Shared Function StartWithUpdateSite(ByVal version As String) As Process
         Dim site As String = ApkToolTests.NewFolder()
         File.WriteAllText(Path.Combine(site, "version.txt"), version)
-        File.Copy(Path.Combine(RepoRoot, "stubs", "UpdateSite", "setup.exe"), Path.Combine(site, "setup.exe"))
+        File.Copy(ServedSetup, Path.Combine(site, "setup.exe"))
         Dim listener As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         listener.Start()
         Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
@@ -60,7 +65,7 @@ Public Class StartTests
                 Dim setup As String = Path.Combine(ToolsFolder, "setup.exe")
                 Answer(Sub() WaitUntil(Function() File.Exists(setup) AndAlso Not OnUI(Function() OpenForms().OfType(Of UpdaterDownloader)().Any())),
                        New Reply("Version 9.9.9.9 of Android Ultimate Toolbox Pro is available", "Download"))
-                Assert.Equal(File.ReadAllBytes(Path.Combine(RepoRoot, "stubs", "UpdateSite", "setup.exe")), File.ReadAllBytes(setup))
+                Assert.Equal(File.ReadAllBytes(ServedSetup), File.ReadAllBytes(setup))
             Finally
                 server.Kill()
             End Try
