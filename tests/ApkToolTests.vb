@@ -6,7 +6,7 @@ Imports Android_Ultimate_Toolbox_Pro
 ''' </summary>
 Public Class ApkToolTests
 
-    Private Shared ReadOnly ToolsFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Android Ultimate Toolbox Pro")
+    Friend Shared ReadOnly ToolsFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Android Ultimate Toolbox Pro")
 
     Friend Shared Function NewFolder() As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))

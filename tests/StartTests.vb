@@ -23,13 +23,12 @@ Public Class StartTests
     ''' </summary>
     Private Shared ReadOnly ServedSetup As String = Path.Combine(RepoRoot, "stubs", "UpdateSite", "setup.exe")
 
-    Private Shared ReadOnly ToolsFolder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "Android Ultimate Toolbox Pro")
-
     ''' <summary>
     ''' Serves version.txt and the stand-in setup.exe with Python's http.server on a free port of
-    ''' 127.0.0.1, then starts the main window with the update check on and UpdateSite pointing there.
+    ''' 127.0.0.1, starts the main window with the update check on and UpdateSite pointing there,
+    ''' runs the job and stops the server.
     ''' </summary>
-    Private Shared Function StartWithUpdateSite(ByVal version As String) As Process
+    Private Shared Sub WithUpdateSite(ByVal version As String, ByVal job As Action)
         Dim site As String = ApkToolTests.NewFolder()
         File.WriteAllText(Path.Combine(site, "version.txt"), version)
         File.Copy(ServedSetup, Path.Combine(site, "setup.exe"))
@@ -37,35 +36,26 @@ Public Class StartTests
         listener.Start()
         Dim port As Integer = CType(listener.LocalEndpoint, Net.IPEndPoint).Port
         listener.Stop()
-        Dim server As Process = Process.Start(New ProcessStartInfo("python3", "-m http.server --bind 127.0.0.1 " & port & " --directory """ & site & """") With {
-                                                  .UseShellExecute = False, .RedirectStandardError = True})
-        WaitUntil(Function()
-                      Try
-                          Using client As New Net.Sockets.TcpClient("127.0.0.1", port)
-                              Return True
-                          End Using
-                      Catch ex As Net.Sockets.SocketException
-                          Return False
-                      End Try
-                  End Function)
-        For Each downloaded As String In {"version.txt", "setup.exe"}
-            File.Delete(Path.Combine(ToolsFolder, downloaded))
-        Next
-        Dim s As Android_Ultimate_Toolbox_Pro.My.MySettings = Settings()
-        s.AutoUpdateCheck = True
-        s.Item("UpdateSite") = "http://127.0.0.1:" & port & "/"
-        NewToolbox()
-        Return server
-    End Function
-
-    <Fact>
-    Public Sub ANewerVersionOnTheUpdateSiteIsOfferedAndItsSetupDownloadedAndStarted()
-        Using server As Process = StartWithUpdateSite("9.9.9.9")
+        Using server As Process = Process.Start(New ProcessStartInfo("python3", "-m http.server --bind 127.0.0.1 " & port & " --directory """ & site & """") With {
+                                                    .UseShellExecute = False, .RedirectStandardError = True})
             Try
-                Dim setup As String = Path.Combine(ToolsFolder, "setup.exe")
-                Answer(Sub() WaitUntil(Function() File.Exists(setup) AndAlso Not OnUI(Function() OpenForms().OfType(Of UpdaterDownloader)().Any())),
-                       New Reply("Version 9.9.9.9 of Android Ultimate Toolbox Pro is available", "Download"))
-                Assert.Equal(File.ReadAllBytes(ServedSetup), File.ReadAllBytes(setup))
+                WaitUntil(Function()
+                              Try
+                                  Using client As New Net.Sockets.TcpClient("127.0.0.1", port)
+                                      Return True
+                                  End Using
+                              Catch ex As Net.Sockets.SocketException
+                                  Return False
+                              End Try
+                          End Function)
+                For Each downloaded As String In {"version.txt", "setup.exe"}
+                    File.Delete(Path.Combine(ApkToolTests.ToolsFolder, downloaded))
+                Next
+                Dim s As Android_Ultimate_Toolbox_Pro.My.MySettings = Settings()
+                s.AutoUpdateCheck = True
+                s.Item("UpdateSite") = "http://127.0.0.1:" & port & "/"
+                NewToolbox()
+                job()
             Finally
                 server.Kill()
             End Try
@@ -73,11 +63,22 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub ANewerVersionOnTheUpdateSiteIsOfferedAndItsSetupDownloadedAndStarted()
+        WithUpdateSite("9.9.9.9",
+            Sub()
+                Dim setup As String = Path.Combine(ApkToolTests.ToolsFolder, "setup.exe")
+                Answer(Sub() WaitUntil(Function() File.Exists(setup) AndAlso Not OnUI(Function() OpenForms().OfType(Of UpdaterDownloader)().Any())),
+                       New Reply("Version 9.9.9.9 of Android Ultimate Toolbox Pro is available", "Download"))
+                Assert.Equal(File.ReadAllBytes(ServedSetup), File.ReadAllBytes(setup))
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub TheRunningVersionOnTheUpdateSiteOpensNoDialog()
-        Using server As Process = StartWithUpdateSite("1.0.0.0")
-            Try
+        WithUpdateSite("1.0.0.0",
+            Sub()
                 ' The download makes the file at once and fills it when the answer has come.
-                Dim downloaded As New FileInfo(Path.Combine(ToolsFolder, "version.txt"))
+                Dim downloaded As New FileInfo(Path.Combine(ApkToolTests.ToolsFolder, "version.txt"))
                 Answer(Sub()
                            WaitUntil(Function()
                                          downloaded.Refresh()
@@ -86,10 +87,7 @@ Public Class StartTests
                            Threading.Thread.Sleep(1000)
                        End Sub)
                 Assert.Empty(OnUI(Function() OpenForms().OfType(Of UpdaterDownloader)().ToList()))
-            Finally
-                server.Kill()
-            End Try
-        End Using
+            End Sub)
     End Sub
 
 End Class
