@@ -331,7 +331,11 @@ Public Class BackupManager
                 MessageBox.Show("Backup was removed successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             Else
                 MessageBox.Show("Backup was not removed successfully! Error message: " & message, "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
-                Directory.Delete(path, True)
+                ' The delete is tried once more; failing again, the failure is already told above.
+                Try
+                    Directory.Delete(path, True)
+                Catch ex As IOException
+                End Try
             End If
             StatusForm.Close()
             BackupManager_Load(New Object, New EventArgs)

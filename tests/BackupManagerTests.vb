@@ -111,12 +111,21 @@ Public Class BackupManagerTests
     <Fact>
     Public Sub RemoveDeletesTheBackupFolder()
         Dim name As String = NewBackup()
+        Dim gone As String = NewBackup()
         Dim manager As BackupManager = OpenManager()
         Answer(
                New Reply("Backup manager", "Remove backup", pick:={name}),
                New Reply("Are you sure you want to remove the backup", "Yes"),
                New Reply("Backup was removed successfully!", "OK"))
         Assert.False(Directory.Exists(Path.Combine(BackupsPath, name)))
+
+        ' A backup whose folder went meanwhile is told as not removed, and the manager goes on.
+        Directory.Delete(Path.Combine(BackupsPath, gone))
+        Answer(
+               New Reply("Backup manager", "Remove backup", pick:={gone}),
+               New Reply("Are you sure you want to remove the backup", "Yes"),
+               New Reply("Backup was not removed successfully!", "OK"))
+        WaitUntil(Function() OnUI(Function() manager.Visible AndAlso Not OpenForms().OfType(Of StatusForm)().Any(Function(f) f.Visible)))
     End Sub
 
     <Fact>
