@@ -7,9 +7,10 @@ Partial Public Class Toolbox
 
     Private Sub btnCreateUpdate_Click(sender As Object, e As EventArgs) Handles btnCreateUpdate.Click
         ' ShowDialog(Me) makes this form the owner and blocks this handler until the dialog
-        ' closes.
+        ' closes; a dialog is not disposed by closing, so it is disposed then.
         Dim updateZipCreator As New UpdateCreator
         updateZipCreator.ShowDialog(Me)
+        updateZipCreator.Dispose()
     End Sub
 
     Private Sub btnFileManager_Click(sender As Object, e As EventArgs) Handles btnFileManager.Click

@@ -31,12 +31,16 @@ Partial Public Class Toolbox
 
     Public Sub SignUpdate(ByVal path As String)
         UpdateStatus("Signing update...")
-        Signer.SignUpdateZip(path)
-        ' The chosen zip is deleted only after SignUpdateZip returns. If signing throws, the file
-        ' stays in place and SigningFinished is never raised.
-        FileIO.FileSystem.DeleteFile(path)
-        MessageBox.Show("Update signed successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
-        RaiseEvent SigningFinished()
+        Try
+            Signer.SignUpdateZip(path)
+            ' The chosen zip is deleted only after SignUpdateZip returns. If signing throws, the
+            ' file stays in place and the failure is reported instead of SigningFinished.
+            FileIO.FileSystem.DeleteFile(path)
+            MessageBox.Show("Update signed successfully!", Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
+            RaiseEvent SigningFinished()
+        Catch ex As Exception
+            Invoke(New Action(Sub() ReportJob(False, ex.Message, "", "Update signed unsuccessfully!")))
+        End Try
     End Sub
 
     Private Sub Toolbox_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing

@@ -47,6 +47,12 @@ Public Class UpdateCreator
                         Continue For
                     End If
                     strPermissions = cd.TextValue
+                    ' A file needs a folder on a partition: the update packs only the folders below
+                    ' "/", so a file at "/" itself would be left out.
+                    If strPermissions.TrimEnd("/"c) = "" Then
+                        MessageBox.Show("A file can't be placed in the root folder '/'. Please choose a folder, such as /system/media/.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+                        Continue For
+                    End If
                     showPermissions = Not cd.CheckBoxChecked
                 End If
                 item.Text = finfo.Name
@@ -298,14 +304,16 @@ Public Class UpdateCreator
             ' the temp folder, so "/system/app/" puts the file under tempfolder\system\app.
             Dim finfo As New IO.FileInfo(tempfolder & uf.AndroidPath.Remove(0, 1) & "\" & New IO.FileInfo(uf.FilePath).Name)
             If Not FileIO.FileSystem.DirectoryExists(finfo.DirectoryName) Then FileIO.FileSystem.CreateDirectory(finfo.DirectoryName)
-            FileIO.FileSystem.CopyFile(uf.FilePath, finfo.FullName)
+            ' A later entry of the same name and destination replaces the earlier one, as on the
+            ' device.
+            FileIO.FileSystem.CopyFile(uf.FilePath, finfo.FullName, True)
             If uf.Permissions.Length > 0 Then permsScript &= vbLf & "set_perm(" & uf.Permissions & ",""" & uf.AndroidPath & "/" & finfo.Name & """);"
             If uf.Symlink.Length > 0 Then symlinksScript &= vbLf & "symlink(""" & uf.Symlink & """,""" & uf.AndroidPath & "/" & finfo.Name & """);"
         Next
         For Each ud As UpdateDirectory In lstDirectories
             Dim dinfo As New IO.DirectoryInfo(tempfolder & ud.AndroidPath.Remove(0, 1) & "\" & New IO.DirectoryInfo(ud.DirectoryPath).Name)
             If FileIO.FileSystem.DirectoryExists(dinfo.FullName) Then FileIO.FileSystem.CreateDirectory(dinfo.FullName)
-            FileIO.FileSystem.CopyDirectory(ud.DirectoryPath, dinfo.FullName)
+            FileIO.FileSystem.CopyDirectory(ud.DirectoryPath, dinfo.FullName, True)
             If ud.Permissions.Length > 0 Then permsScript &= vbLf & "set_perm_recursive(" & ud.Permissions & ",""" & ud.AndroidPath & "/" & dinfo.Name & """);"
         Next
 
@@ -345,8 +353,8 @@ Public Class UpdateCreator
         'And now write it to the updater-script file
         UpdateStatus("Writing updater-script...")
         ' Opened in append mode. If the blueprint already holds an updater-script, this text goes
-        ' after its content.
-        Dim sw As New System.IO.StreamWriter(tempfolder & "META-INF\com\google\android\updater-script", True, System.Text.Encoding.Default)
+        ' after its content. UTF-8 without a byte-order mark, which the recovery reads.
+        Dim sw As New System.IO.StreamWriter(tempfolder & "META-INF\com\google\android\updater-script", True, New System.Text.UTF8Encoding(False))
         sw.Write(script)
         sw.Dispose()
         sw.Close()

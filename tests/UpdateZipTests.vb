@@ -90,14 +90,23 @@ Public Class UpdateZipTests
     End Sub
 
     <Fact>
-    Public Sub AnEntryAddedTwiceIsRefused()
+    Public Sub AnEntryAddedTwiceOrAFileAtTheRootIsRefusedAndAFileOfTheSameNameAndPlaceReplacesTheFirst()
         Dim busybox As String = FlashTests.MakeFile("busybox", "tool")
+        Dim newer As String = FlashTests.MakeFile("busybox", "newer tool")
+        Dim update As String = Path.Combine(ApkToolTests.NewFolder(), "update.zip")
         Dim box As Toolbox = ShowToolbox()
         Dim replies As New List(Of Reply)
         replies.AddRange(AddFile(busybox, "/system/xbin"))
         replies.AddRange(AddFile(busybox, "/system/xbin"))
-        replies.AddRange({New Reply("This entry already exists.", "OK"), New Reply("Update Creator", "Cancel")})
+        replies.Add(New Reply("This entry already exists.", "OK"))
+        replies.AddRange(AddFile(busybox, "/"))
+        replies.Add(New Reply("can't be placed in the root folder", "OK"))
+        replies.AddRange(AddFile(newer, "/system/xbin"))
+        replies.AddRange({New Reply("Update Creator", "Save update.zip as..."),
+                          New Reply("Save update as", "Save", update),
+                          New Reply("Your update was saved successfully!", "OK")})
         Answer(Sub() OnUI(Sub() box.btnCreateUpdate.PerformClick()), replies.ToArray())
+        Assert.Equal("newer tool", ReadEntry(update.Replace("update.zip", "update_signed.zip"), "system/xbin/busybox"))
     End Sub
 
     <Fact>
@@ -113,6 +122,14 @@ Public Class UpdateZipTests
         Assert.False(File.Exists(update))
         AssertSigned(update.Replace("rom.zip", "rom_signed.zip"))
         WaitUntil(Function() Output(box).Contains("Update signed successfully!"))
+
+        ' A file that is no zip is not signed: the failure is told and the file stays.
+        Dim broken As String = FlashTests.MakeFile("broken.zip", "no zip")
+        Answer(Sub() OnUI(Sub() box.btnSignUpdate.PerformClick()),
+               New Reply("Choose update file", "Open", broken),
+               New Reply("Update signed unsuccessfully!", "OK"))
+        Assert.True(File.Exists(broken))
+        Assert.Contains("Update signed unsuccessfully!", Output(box))
     End Sub
 
 End Class
