@@ -189,8 +189,9 @@ Public Class FileManager
         Catch ex As Exception
             MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             ' After a failure the header still holds the previous folder, because it is set only
-            ' after both listings succeed. The refresh reloads that folder.
-            picRefresh_Computer_Click(New Object, New EventArgs)
+            ' after both listings succeed. The refresh reloads that folder, unless that folder is
+            ' the one that failed, as a refresh of a folder that is gone fails again.
+            If hdrDirectory.Text = "" OrElse root <> New IO.DirectoryInfo(hdrDirectory.Text).FullName Then picRefresh_Computer_Click(New Object, New EventArgs)
 
         End Try
     End Sub

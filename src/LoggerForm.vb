@@ -6,12 +6,15 @@ Public Class LoggerForm
     Dim AppDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
     Dim LogcatPath As String = AppDataPath & "\Android Ultimate Toolbox Pro\logcat.txt"
     Dim DmesgPath As String = AppDataPath & "\Android Ultimate Toolbox Pro\dmesg.txt"
+    Dim LogcatThread As Thread
 
     Private Sub btnUpdateLogcat_Click(sender As System.Object, e As System.EventArgs) Handles btnUpdateLogcat.Click
         ' Adb runs on its own thread so the form stays responsive. Every path in UpdateLogcat
-        ' raises an event whose handler stops the marquee.
-        Dim t As New Thread(New ThreadStart(AddressOf UpdateLogcat))
-        t.Start()
+        ' raises an event whose handler stops the marquee. A fetch still running is not started
+        ' again, as both would append the same lines.
+        If LogcatThread IsNot Nothing AndAlso LogcatThread.IsAlive Then Exit Sub
+        LogcatThread = New Thread(New ThreadStart(AddressOf UpdateLogcat))
+        LogcatThread.Start()
         pgbUpdate.Style = ProgressBarStyle.Marquee
         lblStatus.Text = "Updating logcat..."
     End Sub
@@ -60,7 +63,7 @@ Public Class LoggerForm
     End Sub
 
     Private Sub tpgLogcat_Enter(sender As System.Object, e As System.EventArgs) Handles tpgLogcat.Enter
-        ' Every time the tab is entered, another thread starts and another fetch runs.
+        ' Every time the tab is entered, another fetch runs, unless one is still running.
         btnUpdateLogcat_Click(sender, e)
     End Sub
 
@@ -97,7 +100,7 @@ Public Class LoggerForm
         Try
             If Toolbox.android.ConnectedDevices.Count = 0 Then
                 MessageBox.Show("No device connected. Please connect a device and try again.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-                RaiseEvent LogcatUpdated("")
+                RaiseEvent DmesgUpdated("")
             Else
                 ' The redirect sits inside the quoted shell command, so it runs on the device and
                 ' the file is written there.
@@ -110,7 +113,7 @@ Public Class LoggerForm
             End If
         Catch ex As Exception
             MessageBox.Show("Error when getting dmesg. Error message: " & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
-            RaiseEvent LogcatUpdated("")
+            RaiseEvent DmesgUpdated("")
         End Try
     End Sub
 

@@ -102,6 +102,12 @@ Public Class FileManagerAndLoggerTests
                               End Sub))
             Assert.Equal("", OnUI(Function() fm.hdrDirectory.Text))
             Assert.Equal({"/"}, Names(fm.lvwComputerDirectories))
+
+            ' A refresh of a folder that went meanwhile tells so once.
+            OnUI(Sub() fm.GetComputerItems(Path.Combine(computer, "Docs")))
+            Directory.Delete(Path.Combine(computer, "Docs"), True)
+            Answer(Sub() OnUI(Sub() Raise(fm.picRefresh_Computer, "OnClick")),
+                   New Reply("Could not find", "OK"))
         End Using
     End Sub
 
@@ -211,6 +217,16 @@ Public Class FileManagerAndLoggerTests
             Dim rtf As String = File.ReadAllText(Path.Combine(folder, "dmesg.rtf"))
             Assert.StartsWith("{\rtf", rtf)
             Assert.Contains("Linux version", rtf)
+
+            ' A second click while a fetch runs fetches the new lines once.
+            File.WriteAllText(Path.Combine(phone.Folder, "logcat"), "I/Test(1): new line" & vbLf)
+            OnUI(Sub()
+                     logger.btnUpdateLogcat.PerformClick()
+                     logger.btnUpdateLogcat.PerformClick()
+                 End Sub)
+            WaitUntil(Function() OnUI(Function() logger.rtbLogcat.Text.Contains("new line") AndAlso logger.lblStatus.Text = "Ready"))
+            Threading.Thread.Sleep(3000)
+            Assert.Single(OnUI(Function() logger.rtbLogcat.Lines).Where(Function(l) l.Contains("new line")))
         End Using
     End Sub
 
