@@ -60,8 +60,9 @@ Public Class DoNotAskDialog
             Return diagicon
         End Get
         Set(ByVal value As Bitmap)
-            ' Stores a copy, so the caller keeps ownership of the bitmap it passed.
+            ' Stores a copy, so the caller keeps ownership of the bitmap it passed, and shows it.
             diagicon = New Bitmap(CType(value, Image))
+            picIcon.Image = diagicon
         End Set
     End Property
 

@@ -34,9 +34,9 @@ Partial Public Class Toolbox
             Dim lines As String() = txtBuildProp.Lines.ToArray
             txtBuildProp.Clear()
             For Each line As String In lines
-                ' Every line that begins with the key is replaced, including lines for longer keys
-                ' that share the prefix. If no line matches, the property is not added.
-                If line.StartsWith(key) Then
+                ' Every line that sets the key is replaced; a longer key that shares the prefix is
+                ' kept. If no line matches, the property is not added.
+                If line.StartsWith(key & "=") Then
                     line = key & "=" & value
                 End If
                 ' Lines are rejoined with LF only and a trailing LF is added, so CRLF input comes
@@ -46,9 +46,9 @@ Partial Public Class Toolbox
 
             'Let's write the new build.prop and push it to the device
             If FileIO.FileSystem.FileExists(newBuildPropPath) Then FileIO.FileSystem.DeleteFile(newBuildPropPath)
-            ' False overwrites the file. Encoding.Default is the Windows ANSI code page, not
-            ' UTF-8.
-            Dim writer As New StreamWriter(newBuildPropPath, False, System.Text.Encoding.Default)
+            ' False overwrites the file. It is written in UTF-8 without a byte-order mark, as it
+            ' was read.
+            Dim writer As New StreamWriter(newBuildPropPath, False, New System.Text.UTF8Encoding(False))
             writer.Write(txtBuildProp.Text)
             writer.Dispose()
             writer.Close()
@@ -529,8 +529,10 @@ WatchTheVideoReviewToolStripMenuItem.Click
             End With
 
             unpackResult.Start()
+            ' apktool's output is read to its end first, as apktool stalls once the pipe is full.
             ' Blocks the worker until apktool exits, so the next package is not started and the
             ' pulled copy is not deleted while still in use.
+            unpackResult.StandardOutput.ReadToEnd()
             unpackResult.WaitForExit()
             'Let's remove the temporary files
             If item.SubItems(2).Text = "true" Then
@@ -601,7 +603,9 @@ WatchTheVideoReviewToolStripMenuItem.Click
             End With
 
             repackApk.Start()
-            ' The APK must be fully built before it is signed and installed.
+            ' The APK must be fully built before it is signed and installed; its output is read
+            ' first, as apktool stalls once the pipe is full.
+            repackApk.StandardOutput.ReadToEnd()
             repackApk.WaitForExit()
 
             'Let's sign the APK if the user decided to.

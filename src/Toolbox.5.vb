@@ -33,7 +33,8 @@ Partial Public Class Toolbox
             ' The process must finish before the unsigned input is deleted below, since java reads
             ' it until exit.
             p.WaitForExit()
-            If My.Settings.DeleteUnsignedAPK = True Then FileSystem.DeleteFile(s)
+            ' Only a signed copy lets the unsigned input go.
+            If My.Settings.DeleteUnsignedAPK = True AndAlso p.ExitCode = 0 Then FileSystem.DeleteFile(s)
         Next
         ' Raised once after all files, not once per file.
         RaiseEvent APKSigned()
@@ -270,19 +271,21 @@ Partial Public Class Toolbox
                 End With
                 UpdateStatus("Getting API level...")
                 bpp.Start()
-                bpp.WaitForExit()
-                ' The TextBox only serves to split aapt's output into lines.
+                ' The TextBox only serves to split aapt's output into lines. The output is read
+                ' before the wait, as aapt stalls once the pipe is full.
                 Dim tb As New TextBox
                 tb.Multiline = True
                 tb.Text = bpp.StandardOutput.ReadToEnd
-                Dim s As String = ""
+                bpp.WaitForExit()
+                ' An APK that declares no minimum SDK has API level 1, as Android takes it.
+                Dim s As String = "sdkVersion:'1'"
                 ' If several lines start with sdkVersion, the last one wins.
                 For Each line As String In tb.Lines
                     If line.StartsWith("sdkVersion") Then s = line
                 Next
 
                 ' The badging line looks like sdkVersion:'10'; splitting on the colon and trimming
-                ' the quotes gives 10. With no such line, s stays empty and t(1) raises.
+                ' the quotes gives 10.
                 Dim t() As String = s.Split(":")
                 APILevel = CInt(t(1).Trim("'"))
             End If
@@ -355,9 +358,9 @@ Partial Public Class Toolbox
             Dim o As String = jp.Remove(jp.Length - 3, 3) & "odex"
             Dim jarInfo As New FileInfo(jp)
             If FileSystem.FileExists(o) = False Then
-                ' Overwrite is off here, so a file of the same name already in the output folder
-                ' raises.
-                FileSystem.CopyFile(jp, deodexedFilesLocation & "\" & jarInfo.Name)
+                ' A file of the same name already in the output folder is overwritten, as in
+                ' DeodexAPKs.
+                FileSystem.CopyFile(jp, deodexedFilesLocation & "\" & jarInfo.Name, True)
                 Continue For
             End If
 

@@ -200,12 +200,14 @@ Partial Public Class Toolbox
             Do Until android.ConnectedDevices.Count > 0
                 If quitWait Then
                     UpdateTextBox("Operation aborted by user.")
+                    RaiseEvent FrameworkGot(sender)
                     Exit Sub
                 End If
             Loop
         Else
             If android.ConnectedDevices.Count = 0 Then
                 UpdateTextBox("No devices connected.")
+                RaiseEvent FrameworkGot(sender)
                 Exit Sub
             End If
         End If
@@ -215,6 +217,7 @@ Partial Public Class Toolbox
         ' serve adb commands.
         If device.State <> DeviceState.ONLINE And device.State <> DeviceState.RECOVERY Then
             MessageBox.Show("Your device must be booted into Android OS or in recovery mode before getting the framework.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
+            RaiseEvent FrameworkGot(sender)
             Exit Sub
         End If
         Dim PullFramework As AdbCommand = Adb.FormAdbCommand("pull /system/framework """ & framePath & """")
@@ -274,11 +277,17 @@ Partial Public Class Toolbox
             End With
             UpdateStatus("Zip-aligning '" & New IO.FileInfo(filename).Name & "'...")
             ZipAlignProcess.Start()
-            ' The copy below must wait for zipalign to finish writing the output file.
+            ' The copy below must wait for zipalign to finish writing the output file; a file that
+            ' zipalign refused is left as it was.
             ZipAlignProcess.WaitForExit()
-            FileIO.FileSystem.CopyFile(outputfile, filename, True)
-            UpdateStatus("Removing temporary file...")
-            FileIO.FileSystem.DeleteFile(outputfile)
+            If ZipAlignProcess.ExitCode = 0 Then
+                FileIO.FileSystem.CopyFile(outputfile, filename, True)
+                UpdateStatus("Removing temporary file...")
+                FileIO.FileSystem.DeleteFile(outputfile)
+            Else
+                UpdateTextBox("Error: '" & New IO.FileInfo(filename).Name & "' could not be zip-aligned.")
+            End If
+            ZipAlignProcess.Dispose()
         Next
         RaiseEvent APKsAligned()
     End Sub

@@ -113,6 +113,7 @@ Public Class UnpackRepackManager
                         ' booted. Any other state stops here.
                         If .device.State <> DeviceState.ONLINE Then
                             MessageBox.Show("Your device must be booted into Android OS before choosing apps to unpack.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
+                            dlg.Dispose()
                             Exit Sub
                         End If
                     End With
@@ -144,8 +145,11 @@ Public Class UnpackRepackManager
                             lvwAPKs.Items.Add(lvwItem)
                         End If
                     End If
+                    dlgChooseApps.Dispose()
                 End If
         End Select
+        ' Dialogs are not disposed by closing.
+        dlg.Dispose()
 
     End Sub
 

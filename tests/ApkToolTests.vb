@@ -152,6 +152,13 @@ Public Class ApkToolTests
         Dim signed As String = apk.Replace(".apk", "_signed.apk")
         Assert.True(ZipFile.OpenRead(signed).Entries.Any(Function(e) e.FullName = "META-INF/CERT.RSA"))
         Assert.False(File.Exists(apk))
+
+        ' A file that is no APK gets no signed copy, so it stays.
+        Dim broken As String = FlashTests.MakeFile("broken.apk", "no apk")
+        Answer(Sub() OnUI(Sub() box.btnSignAPK.PerformClick()),
+               New Reply("Choose APKs to sign", "Open", broken))
+        WaitUntil(Function() Output(box).Split({"Finished signing APKs."}, StringSplitOptions.None).Length = 3)
+        Assert.True(File.Exists(broken))
     End Sub
 
     <Fact>
@@ -166,6 +173,13 @@ Public Class ApkToolTests
                New Reply("Choose APKs to zip-align", "Open", apk))
         Assert.Equal(0, Run("zipalign", "-c 4 """ & apk & """"))
         Assert.Contains("Finished zip-aligning APKs.", Output(box))
+
+        ' A file that zipalign refuses is left as it was, and the output says so.
+        Dim broken As String = FlashTests.MakeFile("broken.apk", "no apk")
+        Answer(Sub() OnUI(Sub() box.btnZipAlignAPK.PerformClick()),
+               New Reply("Choose APKs to zip-align", "Open", broken))
+        Assert.Contains("Error: 'broken.apk' could not be zip-aligned.", Output(box))
+        Assert.Equal("no apk", File.ReadAllText(broken))
     End Sub
 
     <Fact>
@@ -182,6 +196,28 @@ Public Class ApkToolTests
         Assert.Contains("Lcom/example/One;", DexIn(Path.Combine(deodexed, "One.apk")))
         Assert.Contains("Lcom/example/Lib;", DexIn(Path.Combine(deodexed, "Lib.jar")))
         Assert.Contains("Finished deodexing APKs.", Output(box))
+    End Sub
+
+    <Fact>
+    Public Sub DeodexAnApkOfManyPermissionsWithoutAMinimumSdkAndAPlainJarTwiceIntoOneFolder()
+        Dim odexed As String = NewFolder()
+        Dim deodexed As String = NewFolder()
+        Dim permissions As String = String.Concat(Enumerable.Range(0, 1500).Select(Function(i) "<uses-permission android:name=""com.example.permission.LONG_PERMISSION_NAME_" & i & """ />"))
+        File.Copy(AppTests.MakeApk("com.example.many", "Many.apk", permissions), Path.Combine(odexed, "Many.apk"))
+        MakeDex(Path.Combine(odexed, "Many.odex"), "com/example/Many")
+        Using jar As ZipArchive = ZipFile.Open(Path.Combine(odexed, "Plain.jar"), ZipArchiveMode.Create)
+            jar.CreateEntry("META-INF/MANIFEST.MF")
+        End Using
+        Dim box As Toolbox = ShowToolbox()
+        Settings().FrameworkLocation = MakeFramework()
+        For Each run As Integer In {1, 2}
+            Answer(Sub() OnUI(Sub() box.btnDeodexAPK.PerformClick()),
+                   New Reply("Deodex APKs from:", "Computer"),
+                   New Reply("Select where the odexed APKs or Jars are located", "OK", odexed),
+                   New Reply("Select where the deodexed APKs or Jars should be saved", "OK", deodexed))
+        Next
+        Assert.Contains("Lcom/example/Many;", DexIn(Path.Combine(deodexed, "Many.apk")))
+        Assert.True(File.Exists(Path.Combine(deodexed, "Plain.jar")))
     End Sub
 
     <Fact>

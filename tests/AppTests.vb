@@ -6,14 +6,15 @@ Imports Android_Ultimate_Toolbox_Pro
 Public Class AppTests
 
     ''' <summary>
-    ''' A small real APK, packaged by aapt from a manifest alone.
+    ''' A small real APK, packaged by aapt from a manifest alone, with the manifest's elements given.
     ''' </summary>
-    Friend Shared Function MakeApk(ByVal package As String, Optional ByVal fileName As String = Nothing) As String
+    Friend Shared Function MakeApk(ByVal package As String, Optional ByVal fileName As String = Nothing,
+                                   Optional ByVal elements As String = "<uses-sdk android:minSdkVersion=""10"" />") As String
         Dim folder As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(folder)
         Dim manifest As String = Path.Combine(folder, "AndroidManifest.xml")
         File.WriteAllText(manifest, "<manifest xmlns:android=""http://schemas.android.com/apk/res/android"" package=""" & package & """>" &
-                          "<uses-sdk android:minSdkVersion=""10"" /><application android:label=""App"" /></manifest>")
+                          elements & "<application android:label=""App"" /></manifest>")
         Dim apk As String = Path.Combine(folder, If(fileName, package & ".apk"))
         Process.Start("aapt", "package -f -M """ & manifest & """ -I /usr/share/android-framework-res/framework-res.apk -F """ & apk & """").WaitForExit()
         Return apk

@@ -37,6 +37,7 @@ Public Class RootAndIdentityTests
     <Fact>
     Public Sub EachEditWritesItsPropertyAndKeepsTheOtherLines()
         Using phone As New TestPhone
+            File.AppendAllText(phone.Host("/system/build.prop"), "ro.build.version.release_or_codename=2.3.7" & vbLf)
             Dim box As Toolbox = ShowToolbox()
             Dim seen As List(Of String) = Answer(Sub() OnUI(Sub() box.btnEditDeviceName.PerformClick()),
                                                  New Reply("Enter the new value for the device name", "OK", "My Phone"),
@@ -54,6 +55,7 @@ Public Class RootAndIdentityTests
             Assert.Contains("ro.build.version.release=4.0.4", lines)
             Assert.Contains("ro.build.version.sdk=10", lines)
             Assert.Contains("ro.product.manufacturer=standin", lines)
+            Assert.Contains("ro.build.version.release_or_codename=2.3.7", lines)
         End Using
     End Sub
 
