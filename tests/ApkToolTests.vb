@@ -52,10 +52,17 @@ Public Class ApkToolTests
     Private Shared Sub MakeOdexed(ByVal apkFolder As String, ByVal jarFolder As String)
         File.Copy(AppTests.MakeApk("com.example.one", "One.apk"), Path.Combine(apkFolder, "One.apk"))
         MakeDex(Path.Combine(apkFolder, "One.odex"), "com/example/One")
-        Using jar As ZipArchive = ZipFile.Open(Path.Combine(jarFolder, "Lib.jar"), ZipArchiveMode.Create)
+        MakeJar(Path.Combine(jarFolder, "Lib.jar"))
+        MakeDex(Path.Combine(jarFolder, "Lib.odex"), "com/example/Lib")
+    End Sub
+
+    ''' <summary>
+    ''' A jar that holds only its manifest.
+    ''' </summary>
+    Private Shared Sub MakeJar(ByVal file As String)
+        Using jar As ZipArchive = ZipFile.Open(file, ZipArchiveMode.Create)
             jar.CreateEntry("META-INF/MANIFEST.MF")
         End Using
-        MakeDex(Path.Combine(jarFolder, "Lib.odex"), "com/example/Lib")
     End Sub
 
     ''' <summary>
@@ -205,9 +212,7 @@ Public Class ApkToolTests
         Dim permissions As String = String.Concat(Enumerable.Range(0, 1500).Select(Function(i) "<uses-permission android:name=""com.example.permission.LONG_PERMISSION_NAME_" & i & """ />"))
         File.Copy(AppTests.MakeApk("com.example.many", "Many.apk", permissions), Path.Combine(odexed, "Many.apk"))
         MakeDex(Path.Combine(odexed, "Many.odex"), "com/example/Many")
-        Using jar As ZipArchive = ZipFile.Open(Path.Combine(odexed, "Plain.jar"), ZipArchiveMode.Create)
-            jar.CreateEntry("META-INF/MANIFEST.MF")
-        End Using
+        MakeJar(Path.Combine(odexed, "Plain.jar"))
         Dim box As Toolbox = ShowToolbox()
         Settings().FrameworkLocation = MakeFramework()
         For Each run As Integer In {1, 2}
