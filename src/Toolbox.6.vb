@@ -34,6 +34,10 @@ Partial Public Class Toolbox
                             StatusForm.Close()
                         End If
                 End Select
+            Else
+                ' A failed job ends here too, and its abort request is cleared for the next wait.
+                StatusForm.Close()
+                quitWait = False
             End If
         End If
     End Sub

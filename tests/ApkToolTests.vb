@@ -232,6 +232,14 @@ Public Class ApkToolTests
             Dim deodexed As String = NewFolder()
             Dim box As Toolbox = ShowToolbox()
             Settings().FrameworkLocation = MakeFramework()
+            ' Unplugged, with no waiting: the job ends and closes its status window.
+            File.Delete(Path.Combine(phone.Folder, "state"))
+            Answer(Sub() OnUI(Sub() box.btnDeodexAPK.PerformClick()),
+                   New Reply("Deodex APKs from:", "Device"),
+                   New Reply("Select folders to deodex", "OK", check:={"/system/app"}),
+                   New Reply("Select where the deodexed APKs or Jars should be saved", "OK", deodexed))
+            Assert.Contains("No devices connected.", Output(box))
+            phone.State = "device"
             Answer(Sub() OnUI(Sub() box.btnDeodexAPK.PerformClick()),
                    New Reply("Deodex APKs from:", "Device"),
                    New Reply("Select folders to deodex", "OK", check:={"/system/app", "/system/framework"}),
