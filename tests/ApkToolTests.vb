@@ -227,19 +227,17 @@ Public Class ApkToolTests
 
     <Fact>
     Public Sub DeodexFromThePhoneThenInstallTheDeodexedFiles()
+        Dim deodexed As String = NewFolder()
+        Dim box As Toolbox = ShowToolbox()
+        Settings().FrameworkLocation = MakeFramework()
+        ' With no phone and no waiting, the job ends and closes its status window.
+        Answer(Sub() OnUI(Sub() box.btnDeodexAPK.PerformClick()),
+               New Reply("Deodex APKs from:", "Device"),
+               New Reply("Select folders to deodex", "OK", check:={"/system/app"}),
+               New Reply("Select where the deodexed APKs or Jars should be saved", "OK", deodexed))
+        Assert.Contains("No devices connected.", Output(box))
         Using phone As New TestPhone
             MakeOdexed(phone.Host("/system/app"), phone.Host("/system/framework"))
-            Dim deodexed As String = NewFolder()
-            Dim box As Toolbox = ShowToolbox()
-            Settings().FrameworkLocation = MakeFramework()
-            ' Unplugged, with no waiting: the job ends and closes its status window.
-            File.Delete(Path.Combine(phone.Folder, "state"))
-            Answer(Sub() OnUI(Sub() box.btnDeodexAPK.PerformClick()),
-                   New Reply("Deodex APKs from:", "Device"),
-                   New Reply("Select folders to deodex", "OK", check:={"/system/app"}),
-                   New Reply("Select where the deodexed APKs or Jars should be saved", "OK", deodexed))
-            Assert.Contains("No devices connected.", Output(box))
-            phone.State = "device"
             Answer(Sub() OnUI(Sub() box.btnDeodexAPK.PerformClick()),
                    New Reply("Deodex APKs from:", "Device"),
                    New Reply("Select folders to deodex", "OK", check:={"/system/app", "/system/framework"}),
