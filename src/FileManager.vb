@@ -73,9 +73,9 @@ Public Class FileManager
 
         ' Only the first connected device is used, here and in both phone buttons.
         If Toolbox.android.ConnectedDevices.Count = 0 Then
-            Dim item2 As New ListViewItem
-            item2.Text = "No devices connected. Please connect a device and click the Refresh button."
-            lvwPhoneDirectories.Items.Add(item2)
+            Dim noDeviceItem As New ListViewItem
+            noDeviceItem.Text = "No devices connected. Please connect a device and click the Refresh button."
+            lvwPhoneDirectories.Items.Add(noDeviceItem)
         Else
             Toolbox.strAndroidSerial = Toolbox.android.ConnectedDevices(0)
             Toolbox.device = Toolbox.android.GetConnectedDevice(Toolbox.strAndroidSerial)
@@ -101,25 +101,21 @@ Public Class FileManager
     Sub GetPhoneItems(ByVal root As String)
         
         Try
-            Dim filecommand, dircommand As AdbCommand
+            Dim dircommand, filecommand As AdbCommand
             ' Multiline is set so the adb output can be split through Lines. Empty lines are
             ' skipped in both loops.
-            Dim txtFiles, txtDirs As New TextBox
-            txtDirs.Multiline = True
+            Dim txtDirs, txtFiles As New TextBox
             txtFiles.Multiline = True
+            txtDirs.Multiline = True
             
-            ' The -type f listing is stored in dircommand and ends up in txtDirs, which the second
-            ' loop shows as files.
-            dircommand = Adb.FormAdbCommand("shell ""find " & QuoteDevicePath(root) & " -maxdepth 1 -type f""")
-            ' The -type d listing is stored in filecommand and ends up in txtFiles, which the
-            ' first loop shows as folders.
-            filecommand = Adb.FormAdbCommand("shell ""find " & QuoteDevicePath(root) & " -maxdepth 1 -type d""")
-            txtFiles.Text = Adb.ExecuteAdbCommand(filecommand)
+            filecommand = Adb.FormAdbCommand("shell ""find " & QuoteDevicePath(root) & " -maxdepth 1 -type f""")
+            dircommand = Adb.FormAdbCommand("shell ""find " & QuoteDevicePath(root) & " -maxdepth 1 -type d""")
             txtDirs.Text = Adb.ExecuteAdbCommand(dircommand)
+            txtFiles.Text = Adb.ExecuteAdbCommand(filecommand)
 
             lvwPhoneDirectories.Items.Clear()
             Dim item As ListViewItem
-            For Each line As String In txtFiles.Lines
+            For Each line As String In txtDirs.Lines
                 If line = "" Then
                     Continue For
                 End If
@@ -139,7 +135,7 @@ Public Class FileManager
                 lvwPhoneDirectories.Items.Add(item)
             Next
 
-            For Each line As String In txtDirs.Lines
+            For Each line As String In txtFiles.Lines
                 If line = "" Then Continue For
 
                 item = New ListViewItem("", 1)
@@ -220,8 +216,7 @@ Public Class FileManager
 
   
     Private Sub picUp_Computer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picUp_Computer.Click
-        Dim size As Integer = hdrDirectory.Text.Length
-        If size = 0 Then
+        If hdrDirectory.Text.Length = 0 Then
             MessageBox.Show("You can't go higher than this.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
         ElseIf New IO.DirectoryInfo(hdrDirectory.Text).Parent Is Nothing Then ' a drive root, "C:\" or "/"
@@ -250,18 +245,14 @@ Public Class FileManager
 
             ' The header ends in "\", and Parent still returns the folder above. Example:
             ' "C:\Users\" gives "C:\".
-            Dim di As New IO.DirectoryInfo(hdrDirectory.Text)
-            Dim upfolder As String = di.Parent.FullName
-
-            GetComputerItems(upfolder)
+            GetComputerItems(New IO.DirectoryInfo(hdrDirectory.Text).Parent.FullName)
         End If
     End Sub
 
     Private Sub picRefresh_Computer_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picRefresh_Computer.Click
-        Dim size As Integer = hdrDirectory.Text.Length
         ' At the drive list level there is no folder to reload, so the drives are enumerated
         ' again.
-        If size = 0 Then
+        If hdrDirectory.Text.Length = 0 Then
             Dim di As IO.DriveInfo
             Dim item As ListViewItem
             lvwComputerDirectories.Items.Clear()
@@ -282,9 +273,7 @@ Public Class FileManager
             Next
             hdrDirectory.Text = ""
         Else
-            Dim di As New IO.DirectoryInfo(hdrDirectory.Text)
-            Dim updir As String = di.FullName
-            GetComputerItems(updir)
+            GetComputerItems(New IO.DirectoryInfo(hdrDirectory.Text).FullName)
         End If
     End Sub
 
@@ -299,10 +288,10 @@ Public Class FileManager
    
     Private Sub picUp_Phone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picUp_Phone.Click
         If Toolbox.android.ConnectedDevices.Count = 0 Then
-            Dim item2 As New ListViewItem
-            item2.Text = "No devices connected. Please connect a device and click the Refresh button."
+            Dim noDeviceItem As New ListViewItem
+            noDeviceItem.Text = "No devices connected. Please connect a device and click the Refresh button."
             lvwPhoneDirectories.Items.Clear()
-            lvwPhoneDirectories.Items.Add(item2)
+            lvwPhoneDirectories.Items.Add(noDeviceItem)
             hdrPhoneDir.Text = "Android device"
         Else
 
@@ -323,10 +312,10 @@ Public Class FileManager
                     Return
                 End If
 
-                Dim strRead As String = hdrPhoneDir.Text
+                Dim folder As String = hdrPhoneDir.Text
                 ' The placeholder header means no listing is shown yet, so going up starts at the
                 ' root.
-                If strRead = "Android device" Then
+                If folder = "Android device" Then
 
                     GetPhoneItems("/")
                     Return
@@ -334,14 +323,14 @@ Public Class FileManager
                 ' The trailing "/" is removed first so the search finds the parent's separator.
                 ' Example: "/sdcard/Music/" becomes "/sdcard/Music"; the last "/" is at 7, which
                 ' gives "/sdcard/".
-                strRead = strRead.Remove(strRead.Length - 1, 1)
+                folder = folder.Remove(folder.Length - 1, 1)
                 Dim index As Integer
 
-                For i = strRead.Length - 1 To 0 Step -1
-                    If strRead(i) = "/" Then index = i : Exit For
+                For i = folder.Length - 1 To 0 Step -1
+                    If folder(i) = "/" Then index = i : Exit For
                 Next
 
-                GetPhoneItems(strRead.Substring(0, index + 1))
+                GetPhoneItems(folder.Substring(0, index + 1))
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
             End Try
@@ -354,10 +343,10 @@ Public Class FileManager
   
     Private Sub picRefresh_Phone_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles picRefresh_Phone.Click
         If Toolbox.android.ConnectedDevices.Count = 0 Then
-            Dim item2 As New ListViewItem
-            item2.Text = "No devices connected. Please connect a device and click the Refresh button."
+            Dim noDeviceItem As New ListViewItem
+            noDeviceItem.Text = "No devices connected. Please connect a device and click the Refresh button."
             lvwPhoneDirectories.Items.Clear()
-            lvwPhoneDirectories.Items.Add(item2)
+            lvwPhoneDirectories.Items.Add(noDeviceItem)
             hdrPhoneDir.Text = "Android device"
         Else
 
@@ -453,10 +442,8 @@ Public Class FileManager
                 MessageBox.Show("Folder was coppied successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             End If
             StatusForm.Close()
-            Dim onething As New Object
-            Dim [nothing] As New EventArgs
-            picRefresh_Computer_Click(onething, [nothing])
-            picRefresh_Phone_Click(onething, [nothing])
+            picRefresh_Computer_Click(New Object, New EventArgs)
+            picRefresh_Phone_Click(New Object, New EventArgs)
 
         End If
 
@@ -565,36 +552,32 @@ Public Class FileManager
                 MessageBox.Show("File was coppied successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             End If
             StatusForm.Close()
-            Dim onething As New Object
-            Dim [nothing] As New EventArgs
-            picRefresh_Computer_Click(onething, [nothing])
-            picRefresh_Phone_Click(onething, [nothing])
+            picRefresh_Computer_Click(New Object, New EventArgs)
+            picRefresh_Phone_Click(New Object, New EventArgs)
         End If
     End Sub
 
     Private Sub RenameFileToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RenameFileToolStripMenuItem.Click
 
-        Dim renameFolder As New TextDialog
-        With renameFolder
+        Dim renameFile As New TextDialog
+        With renameFile
             .Text = "Set name"
             .Description = "Enter a new name for the file:"
             .InitialValue = lvwComputerDirectories.SelectedItems(0).Text
         End With
 
-        If renameFolder.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-            Dim orig_name As String = hdrDirectory.Text & lvwComputerDirectories.SelectedItems(0).Text
-            Dim extension As String
-            Dim f As New IO.FileInfo(orig_name)
-            extension = f.Extension
-            Dim x As String = renameFolder.TextValue
+        If renameFile.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            Dim originalPath As String = hdrDirectory.Text & lvwComputerDirectories.SelectedItems(0).Text
+            Dim extension As String = New IO.FileInfo(originalPath).Extension
+            Dim newName As String = renameFile.TextValue
             ' The old extension is added when the new name does not end with it. Example:
             ' "report.txt" renamed to "notes" becomes "notes.txt". The comparison is
             ' case-sensitive, so "notes.TXT" becomes "notes.TXT.txt". A file with no extension has
             ' "" as its extension, so the name is kept as typed.
-            If Not x.EndsWith(extension) Then x += extension
+            If Not newName.EndsWith(extension) Then newName += extension
 
             ' RenameFile takes a bare name, not a path, so the file stays in the same folder.
-            My.Computer.FileSystem.RenameFile(orig_name, x)
+            My.Computer.FileSystem.RenameFile(originalPath, newName)
             MessageBox.Show("File was renamed successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             picRefresh_Computer_Click(sender, e)
         End If
@@ -661,10 +644,8 @@ Public Class FileManager
                 MessageBox.Show("Folder was coppied successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             End If
             StatusForm.Close()
-            Dim onething As New Object
-            Dim [nothing] As New EventArgs
-            picRefresh_Computer_Click(onething, [nothing])
-            picRefresh_Phone_Click(onething, [nothing])
+            picRefresh_Computer_Click(New Object, New EventArgs)
+            picRefresh_Phone_Click(New Object, New EventArgs)
         End If
     End Sub
 
@@ -740,11 +721,11 @@ Public Class FileManager
         Dim renameFolder As New TextDialog
         ' The trailing "/" is removed so the dialog shows the plain folder name and the mv source
         ' is the folder path.
-        Dim textbox_text As String = lvwPhoneDirectories.SelectedItems(0).Text.Remove(lvwPhoneDirectories.SelectedItems(0).Text.Length - 1, 1)
+        Dim folderName As String = lvwPhoneDirectories.SelectedItems(0).Text.Remove(lvwPhoneDirectories.SelectedItems(0).Text.Length - 1, 1)
         With renameFolder
             .Text = "Set name"
             .Description = "Enter a new name for the folder:"
-            .InitialValue = textbox_text
+            .InitialValue = folderName
         End With
 
         If renameFolder.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
@@ -755,7 +736,7 @@ Public Class FileManager
                     MessageBox.Show("The name contains characters that are not allowed.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     Return
                 End If
-                Dim command_move As AdbCommand = Adb.FormAdbCommand("shell ""mv " & QuoteDevicePath(hdrPhoneDir.Text & textbox_text) & " " & QuoteDevicePath(hdrPhoneDir.Text & renameFolder.TextValue) & """")
+                Dim command_move As AdbCommand = Adb.FormAdbCommand("shell ""mv " & QuoteDevicePath(hdrPhoneDir.Text & folderName) & " " & QuoteDevicePath(hdrPhoneDir.Text & renameFolder.TextValue) & """")
 
                 ' The remount runs before the mv, as for every change made on the device.
                 Dim command_mount As AdbCommand = Adb.FormAdbCommand("remount")
@@ -772,12 +753,12 @@ Public Class FileManager
     Private Sub DeleteFolderToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteFolderToolStripMenuItem.Click
         ' The trailing "/" is removed so the confirmation message and the rm path use the plain
         ' folder name.
-        Dim textbox_text As String = lvwPhoneDirectories.SelectedItems(0).Text.Remove(lvwPhoneDirectories.SelectedItems(0).Text.Length - 1, 1)
-        If MessageBox.Show("Are you sure you want to remove '" & textbox_text & "' and all of its content?", "Android Ultimate Toolbox Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+        Dim folderName As String = lvwPhoneDirectories.SelectedItems(0).Text.Remove(lvwPhoneDirectories.SelectedItems(0).Text.Length - 1, 1)
+        If MessageBox.Show("Are you sure you want to remove '" & folderName & "' and all of its content?", "Android Ultimate Toolbox Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
             Try
                 Dim command_mount As AdbCommand = Adb.FormAdbCommand("remount")
                 ' -r removes the folder together with everything inside it.
-                Dim command_rm As AdbCommand = Adb.FormAdbCommand("shell ""rm -r " & QuoteDevicePath(hdrPhoneDir.Text & textbox_text) & """")
+                Dim command_rm As AdbCommand = Adb.FormAdbCommand("shell ""rm -r " & QuoteDevicePath(hdrPhoneDir.Text & folderName) & """")
                 Adb.ExecuteAdbCommand(command_mount)
                 Adb.ExecuteAdbCommand(command_rm)
                 MessageBox.Show("Folder was removed successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
@@ -828,10 +809,8 @@ Public Class FileManager
                 MessageBox.Show("File was coppied successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
             End If
             StatusForm.Close()
-            Dim onething As New Object
-            Dim [nothing] As New EventArgs
-            picRefresh_Computer_Click(onething, [nothing])
-            picRefresh_Phone_Click(onething, [nothing])
+            picRefresh_Computer_Click(New Object, New EventArgs)
+            picRefresh_Phone_Click(New Object, New EventArgs)
         End If
 
     End Sub
@@ -862,22 +841,22 @@ Public Class FileManager
     End Sub
 
     Private Sub RenameFileToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles RenameFileToolStripMenuItem1.Click
-        Dim renameFolder As New TextDialog
+        Dim renameFile As New TextDialog
         ' Phone file names carry no trailing "/", so the text is used as it is.
-        Dim textbox_text As String = lvwPhoneDirectories.SelectedItems(0).Text
-        With renameFolder
+        Dim fileName As String = lvwPhoneDirectories.SelectedItems(0).Text
+        With renameFile
             .Text = "Set name"
             .Description = "Enter a new name for the file (extension included):"
-            .InitialValue = textbox_text
+            .InitialValue = fileName
         End With
 
-        If renameFolder.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+        If renameFile.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             Try
-                If Not IsSafeShellText(renameFolder.TextValue) Then
+                If Not IsSafeShellText(renameFile.TextValue) Then
                     MessageBox.Show("The name contains characters that are not allowed.", "Error", MessageBoxButtons.OK, MessageBoxIcon.Error, MessageBoxDefaultButton.Button1)
                     Return
                 End If
-                Dim command_move As AdbCommand = Adb.FormAdbCommand("shell ""mv " & QuoteDevicePath(hdrPhoneDir.Text & textbox_text) & " " & QuoteDevicePath(hdrPhoneDir.Text & renameFolder.TextValue) & """")
+                Dim command_move As AdbCommand = Adb.FormAdbCommand("shell ""mv " & QuoteDevicePath(hdrPhoneDir.Text & fileName) & " " & QuoteDevicePath(hdrPhoneDir.Text & renameFile.TextValue) & """")
                 Dim command_mount As AdbCommand = Adb.FormAdbCommand("remount")
                 Adb.ExecuteAdbCommand(command_mount)
                 Adb.ExecuteAdbCommand(command_move)
@@ -891,11 +870,11 @@ Public Class FileManager
 
     Private Sub DeleteFileToolStripMenuItem1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DeleteFileToolStripMenuItem1.Click
         ' The name is used without change because file entries have no trailing "/".
-        Dim textbox_text As String = lvwPhoneDirectories.SelectedItems(0).Text
-        If MessageBox.Show("Are you sure you want to remove '" & textbox_text & "'?", "Android Ultimate Toolbox Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
+        Dim fileName As String = lvwPhoneDirectories.SelectedItems(0).Text
+        If MessageBox.Show("Are you sure you want to remove '" & fileName & "'?", "Android Ultimate Toolbox Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2) = Windows.Forms.DialogResult.Yes Then
             Try
                 Dim command_mount As AdbCommand = Adb.FormAdbCommand("remount")
-                Dim command_rm As AdbCommand = Adb.FormAdbCommand("shell ""rm " & QuoteDevicePath(hdrPhoneDir.Text & textbox_text) & """")
+                Dim command_rm As AdbCommand = Adb.FormAdbCommand("shell ""rm " & QuoteDevicePath(hdrPhoneDir.Text & fileName) & """")
                 Adb.ExecuteAdbCommand(command_mount)
                 Adb.ExecuteAdbCommand(command_rm)
                 MessageBox.Show("File was removed successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
