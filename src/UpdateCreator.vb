@@ -24,17 +24,17 @@ Public Class UpdateCreator
         End With
         Dim result As DialogResult = ofd.ShowDialog(Me)
         If result = Windows.Forms.DialogResult.OK Then
-            Dim showPermissions As Boolean = True
-            Dim strPermissions As String = ""
+            Dim askDestination As Boolean = True
+            Dim strDestination As String = ""
             For Each strFile As String In ofd.FileNames
                 Dim finfo As New IO.FileInfo(strFile)
                 Dim item As New ListViewItem("", 0)
                 Dim uf = New UpdateFile
                 ' Once "Use for next files" is checked, the remaining selected files reuse the
                 ' last destination without asking. Cancel skips only the current file.
-                If showPermissions Then
-                    Dim cd As New ComboCheckDialog
-                    With cd
+                If askDestination Then
+                    Dim destinationDialog As New ComboCheckDialog
+                    With destinationDialog
                         .Description = "Set the destination of the file '" + finfo.Name + "' in the Android system:"
                         .Text = "Set Android destination"
                         .InitialValue = "/"
@@ -42,22 +42,22 @@ Public Class UpdateCreator
                         .CheckBoxDescription = "Use for next files"
                         .CheckBoxChecked = False
                     End With
-                    result = cd.ShowDialog(Me)
+                    result = destinationDialog.ShowDialog(Me)
                     If result = Windows.Forms.DialogResult.Cancel Then
                         Continue For
                     End If
-                    strPermissions = cd.TextValue
+                    strDestination = destinationDialog.TextValue
                     ' A file needs a folder on a partition: the update packs only the folders below
                     ' "/", so a file at "/" itself would be left out.
-                    If strPermissions.TrimEnd("/"c) = "" Then
+                    If strDestination.TrimEnd("/"c) = "" Then
                         MessageBox.Show("A file can't be placed in the root folder '/'. Please choose a folder, such as /system/media/.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
                         Continue For
                     End If
-                    showPermissions = Not cd.CheckBoxChecked
+                    askDestination = Not destinationDialog.CheckBoxChecked
                 End If
                 item.Text = finfo.Name
                 item.SubItems.Add(finfo.FullName)
-                item.SubItems.Add(strPermissions)
+                item.SubItems.Add(strDestination)
                 item.SubItems.Add("")
                 item.SubItems.Add("")
                 ' Bytes to MB with three decimals. For example, 1,572,864 / 1,048,576 gives "1.5
@@ -77,7 +77,7 @@ Public Class UpdateCreator
                 Next
                 lvwUpdateItems.Items.Add(item)
                 uf.FilePath = finfo.FullName
-                uf.AndroidPath = strPermissions
+                uf.AndroidPath = strDestination
                 lstFiles.Add(uf)
             Next
         End If
@@ -90,20 +90,20 @@ Public Class UpdateCreator
             Dim dinfo As New IO.DirectoryInfo(fbd.SelectedPath)
             Dim ud = New UpdateDirectory
             Dim item As New ListViewItem("", 1)
-            Dim cd As New ComboDialog()
-            With cd
+            Dim destinationDialog As New ComboDialog()
+            With destinationDialog
                 .Description = "Set the destination of the folder '" + dinfo.Name + "' in the Android system:"
                 .Text = "Set Android destination"
                 .InitialValue = "/"
                 .ComboBoxItems = {"/system/media/", "/system/app/", "/data/", "/data/app/"}
             End With
-            Dim result As DialogResult = cd.ShowDialog(Me)
+            Dim result As DialogResult = destinationDialog.ShowDialog(Me)
             If result = Windows.Forms.DialogResult.Cancel Then
                 Exit Sub
             End If
             item.Text = dinfo.Name
             item.SubItems.Add(dinfo.FullName)
-            item.SubItems.Add(cd.TextValue)
+            item.SubItems.Add(destinationDialog.TextValue)
             item.SubItems.Add("")
             item.SubItems.Add("")
             Dim folderSize As Double = 0
@@ -121,7 +121,7 @@ Public Class UpdateCreator
             Next
             lvwUpdateItems.Items.Add(item)
             ud.DirectoryPath = dinfo.FullName
-            ud.AndroidPath = cd.TextValue
+            ud.AndroidPath = destinationDialog.TextValue
             lstDirectories.Add(ud)
         End If
     End Sub
@@ -163,9 +163,9 @@ Public Class UpdateCreator
             ' values set when the row was added.
             Select Case lvwUpdateItems.SelectedItems(0).Tag
                 Case "file"
-                    lstFiles.Remove(GetListItemByName(lstFiles, lvwUpdateItems.SelectedItems(0)))
+                    lstFiles.Remove(GetListItemByPaths(lstFiles, lvwUpdateItems.SelectedItems(0)))
                 Case "dir"
-                    lstDirectories.Remove(GetListItemByName(lstDirectories, lvwUpdateItems.SelectedItems(0)))
+                    lstDirectories.Remove(GetListItemByPaths(lstDirectories, lvwUpdateItems.SelectedItems(0)))
                 Case "kernel"
                     BootEntry = False
             End Select
@@ -177,7 +177,7 @@ Public Class UpdateCreator
     ''' Matches on source path (column 1) and destination (column 2). The duplicate check on add
     ''' keeps that pair unique. Returns Nothing when no entry matches.
     ''' </summary>
-    Private Function GetListItemByName(list As List(Of UpdateFile), lvitem As ListViewItem) As UpdateFile
+    Private Function GetListItemByPaths(list As List(Of UpdateFile), lvitem As ListViewItem) As UpdateFile
         For Each uf As UpdateFile In list
             If uf.FilePath = lvitem.SubItems(1).Text And uf.AndroidPath = lvitem.SubItems(2).Text Then
                 Return uf
@@ -185,7 +185,7 @@ Public Class UpdateCreator
         Next
         Return Nothing
     End Function
-    Private Function GetListItemByName(list As List(Of UpdateDirectory), lvitem As ListViewItem) As UpdateDirectory
+    Private Function GetListItemByPaths(list As List(Of UpdateDirectory), lvitem As ListViewItem) As UpdateDirectory
         For Each ud As UpdateDirectory In list
             If ud.DirectoryPath = lvitem.SubItems(1).Text And ud.AndroidPath = lvitem.SubItems(2).Text Then
                 Return ud
@@ -198,29 +198,29 @@ Public Class UpdateCreator
             MessageBox.Show("Please select an update entry first.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button1)
             Exit Sub
         Else
-            Dim td As New ComboDialog
-            td.Text = "Set permissions"
+            Dim permissionsDialog As New ComboDialog
+            permissionsDialog.Text = "Set permissions"
             Select Case lvwUpdateItems.SelectedItems(0).Tag
                 Case "file"
                     ' The text is pasted as-is as the leading arguments of set_perm, so "0,0,0644"
                     ' becomes set_perm(0,0,0644,"<path>").
-                    td.Description = "Type the permissions in this way: uid,gid,mode" & Environment.NewLine & "Example: '0,0,0644'"
-                    td.InitialValue = lvwUpdateItems.SelectedItems(0).SubItems(3).Text
-                    td.ComboBoxItems = {"0,0,0644", "0,0,0777", "0,0,0755"}
-                    If td.ShowDialog(Me) = DialogResult.OK Then
-                        lvwUpdateItems.SelectedItems(0).SubItems(3).Text = td.TextValue
-                        GetListItemByName(lstFiles, lvwUpdateItems.SelectedItems(0)).Permissions = td.TextValue
+                    permissionsDialog.Description = "Type the permissions in this way: uid,gid,mode" & Environment.NewLine & "Example: '0,0,0644'"
+                    permissionsDialog.InitialValue = lvwUpdateItems.SelectedItems(0).SubItems(3).Text
+                    permissionsDialog.ComboBoxItems = {"0,0,0644", "0,0,0777", "0,0,0755"}
+                    If permissionsDialog.ShowDialog(Me) = DialogResult.OK Then
+                        lvwUpdateItems.SelectedItems(0).SubItems(3).Text = permissionsDialog.TextValue
+                        GetListItemByPaths(lstFiles, lvwUpdateItems.SelectedItems(0)).Permissions = permissionsDialog.TextValue
                         MessageBox.Show("Permissions set successfully.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     End If
                 Case "dir"
                     ' Same here for set_perm_recursive. The four values are uid, gid, folder mode,
                     ' file mode.
-                    td.Description = "Type the permissions in this way: uid,gid,dirmode,filemode" & Environment.NewLine & "Example: '0,0,0755,0644'"
-                    td.InitialValue = lvwUpdateItems.SelectedItems(0).SubItems(3).Text
-                    td.ComboBoxItems = {"0,0,0755,0644", "0,0,0755,0777", "0,0,0777,0755"}
-                    If td.ShowDialog(Me) = DialogResult.OK Then
-                        lvwUpdateItems.SelectedItems(0).SubItems(3).Text = td.TextValue
-                        GetListItemByName(lstDirectories, lvwUpdateItems.SelectedItems(0)).Permissions = td.TextValue
+                    permissionsDialog.Description = "Type the permissions in this way: uid,gid,dirmode,filemode" & Environment.NewLine & "Example: '0,0,0755,0644'"
+                    permissionsDialog.InitialValue = lvwUpdateItems.SelectedItems(0).SubItems(3).Text
+                    permissionsDialog.ComboBoxItems = {"0,0,0755,0644", "0,0,0755,0777", "0,0,0777,0755"}
+                    If permissionsDialog.ShowDialog(Me) = DialogResult.OK Then
+                        lvwUpdateItems.SelectedItems(0).SubItems(3).Text = permissionsDialog.TextValue
+                        GetListItemByPaths(lstDirectories, lvwUpdateItems.SelectedItems(0)).Permissions = permissionsDialog.TextValue
                         MessageBox.Show("Permissions set successfully.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     End If
                 Case "kernel"
@@ -236,13 +236,13 @@ Public Class UpdateCreator
         Else
             Select Case lvwUpdateItems.SelectedItems(0).Tag
                 Case "file"
-                    Dim td As New TextDialog
-                    td.Text = "Symlink"
-                    td.Description = "Type where you want to symlink the file." & Environment.NewLine & "Example: busybox"
-                    td.InitialValue = lvwUpdateItems.SelectedItems(0).SubItems(4).Text
-                    If td.ShowDialog(Me) = DialogResult.OK Then
-                        lvwUpdateItems.SelectedItems(0).SubItems(4).Text = td.TextValue
-                        GetListItemByName(lstFiles, lvwUpdateItems.SelectedItems(0)).Symlink = td.TextValue
+                    Dim symlinkDialog As New TextDialog
+                    symlinkDialog.Text = "Symlink"
+                    symlinkDialog.Description = "Type where you want to symlink the file." & Environment.NewLine & "Example: busybox"
+                    symlinkDialog.InitialValue = lvwUpdateItems.SelectedItems(0).SubItems(4).Text
+                    If symlinkDialog.ShowDialog(Me) = DialogResult.OK Then
+                        lvwUpdateItems.SelectedItems(0).SubItems(4).Text = symlinkDialog.TextValue
+                        GetListItemByPaths(lstFiles, lvwUpdateItems.SelectedItems(0)).Symlink = symlinkDialog.TextValue
                         MessageBox.Show("Symlink set successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
                     End If
                 Case "dir"
@@ -282,16 +282,16 @@ Public Class UpdateCreator
     ''' </summary>
     Public Sub CreateUpdate()
         'Create a temporary directory where we can process the update
-        Dim local As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
+        Dim appDataPath As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData)
         ' This is a fixed path and is wiped at the start of every build, so two builds must not
         ' run at once.
-        Dim tempfolder As String = local & "\Android Ultimate Toolbox Pro\update_current\"
+        Dim tempfolder As String = appDataPath & "\Android Ultimate Toolbox Pro\update_current\"
         If FileIO.FileSystem.DirectoryExists(tempfolder) Then FileIO.FileSystem.DeleteDirectory(tempfolder, FileIO.DeleteDirectoryOption.DeleteAllContents)
         FileIO.FileSystem.CreateDirectory(tempfolder)
         FileIO.FileSystem.CreateDirectory(tempfolder & "META-INF")
         ' The package's META-INF, including the com\google\android folder that the updater-script
         ' goes into, comes from update_blueprint. CopyDirectory throws if that folder is missing.
-        FileIO.FileSystem.CopyDirectory(local & "\Android Ultimate Toolbox Pro\update_blueprint\META-INF", tempfolder & "META-INF")
+        FileIO.FileSystem.CopyDirectory(appDataPath & "\Android Ultimate Toolbox Pro\update_blueprint\META-INF", tempfolder & "META-INF")
 
         'Copy the files/directories to the temp folder
         UpdateStatus("Copying temporary files...")
@@ -365,8 +365,7 @@ Public Class UpdateCreator
         If FileIO.FileSystem.FileExists(FileName) Then FileIO.FileSystem.DeleteFile(FileName)
         ' Any earlier file at FileName was deleted first, so the archive starts empty.
         Using zip = New Ionic.Zip.ZipFile(FileName)
-            ' DotNetZip level 9 is its best compression.
-            zip.CompressionLevel = 9
+            zip.CompressionLevel = Ionic.Zlib.CompressionLevel.BestCompression
             For Each strFolder As String In FileIO.FileSystem.GetDirectories(tempfolder, FileIO.SearchOption.SearchTopLevelOnly)
                 ' Each top-level folder is stored under its own name, so the archive layout
                 ' mirrors the device root.
@@ -406,8 +405,7 @@ Public Class UpdateCreator
     ''' </summary>
     Public Sub CreateUpdate_UpdateCreated() Handles Me.UpdateCreated
         If Me.InvokeRequired Then
-            Dim d As New MethodInvoker(AddressOf CreateUpdate_UpdateCreated)
-            Me.Invoke(d)
+            Me.Invoke(New MethodInvoker(AddressOf CreateUpdate_UpdateCreated))
         Else
             StatusForm.Close()
             MessageBox.Show("Your update was saved successfully!", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
