@@ -1,7 +1,6 @@
 Imports System.Threading
 Imports RegawMOD.Android
 Imports System.IO
-Imports System.ComponentModel
 Imports Microsoft.VisualBasic.FileIO
 
 Partial Public Class Toolbox
@@ -16,25 +15,25 @@ Partial Public Class Toolbox
     End Sub
 
     Public Sub SignAPK(ByVal apks() As String)
-        For Each s As String In apks
-            UpdateStatus("Signing '" & New System.IO.FileInfo(s).Name & "'...")
-            Dim p As Process = New Process
+        For Each apk As String In apks
+            UpdateStatus("Signing '" & New System.IO.FileInfo(apk).Name & "'...")
+            Dim signapk As New Process
             ' The last four characters are dropped as the extension: "C:\apps\Foo.apk" becomes
             ' "C:\apps\Foo_signed.apk", next to the input.
-            Dim outfile As String = s.Remove(s.Length - 4, 4) & "_signed.apk"
-            With p.StartInfo
+            Dim outfile As String = apk.Remove(apk.Length - 4, 4) & "_signed.apk"
+            With signapk.StartInfo
                 .FileName = "java"
-                .Arguments = "-jar """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\signapk.jar"" """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\testkey.x509.pem"" """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\testkey.pk8"" """ & s & """ """ & outfile & """"
+                .Arguments = "-jar """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\signapk.jar"" """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\testkey.x509.pem"" """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\testkey.pk8"" """ & apk & """ """ & outfile & """"
                 .RedirectStandardOutput = True
                 .UseShellExecute = False
                 .CreateNoWindow = True
             End With
-            p.Start()
+            signapk.Start()
             ' The process must finish before the unsigned input is deleted below, since java reads
             ' it until exit.
-            p.WaitForExit()
+            signapk.WaitForExit()
             ' Only a signed copy lets the unsigned input go.
-            If My.Settings.DeleteUnsignedAPK = True AndAlso p.ExitCode = 0 Then FileSystem.DeleteFile(s)
+            If My.Settings.DeleteUnsignedAPK = True AndAlso signapk.ExitCode = 0 Then FileSystem.DeleteFile(apk)
         Next
         ' Raised once after all files, not once per file.
         RaiseEvent APKSigned()
@@ -58,8 +57,8 @@ Partial Public Class Toolbox
 #Region "Framework Dependencies"
     Public Sub AskForDependencies(ByVal tempDir As String)
 
-        Dim d2 As New DoNotAskDialog
-        With d2
+        Dim askDialog As New DoNotAskDialog
+        With askDialog
             .DialogType = DoNotAskDialog.DialogMode.YesNo
             .Text = "Android Ultimate Toolbox Pro"
             .Message = "Do you want to get the needed framework dependencies?"
@@ -67,7 +66,7 @@ Partial Public Class Toolbox
         End With
         ' Asked on the UI thread, as SetupFramework asks, since under Mono the status window that
         ' the caller shows meanwhile disables a dialog of another thread.
-        If Invoke(New Func(Of DialogResult)(AddressOf d2.ShowDialog)) = Windows.Forms.DialogResult.Yes Then
+        If Invoke(New Func(Of DialogResult)(AddressOf askDialog.ShowDialog)) = Windows.Forms.DialogResult.Yes Then
             If My.Settings.WaitForDevice = True Then ' User wants to wait a device
                 UpdateStatus("Waiting for device... (pres 'Esc' to quit)")
                 ' Polls with no pause; only a connected device or the shared quitWait flag ends
@@ -89,7 +88,7 @@ Partial Public Class Toolbox
             device = android.GetConnectedDevice(strAndroidSerial)
 
             ' We have a device, but is it booted into Android or in Recovery mode?
-            If device.State <> DeviceState.Online And device.State <> DeviceState.Recovery Then
+            If device.State <> DeviceState.ONLINE And device.State <> DeviceState.RECOVERY Then
                 MessageBox.Show("Your device must be booted into Android OS or in recovery mode before getting framework dependencies.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 UpdateTextBox("Error: device not booted into Android OS or recovery mode.")
                 Exit Sub
@@ -97,14 +96,14 @@ Partial Public Class Toolbox
 
             ' We got a device, now let us extract the framework-res.apk and the com.htc.resources.apk
 
-            Dim adbCmd As AdbCommand = Adb.FormAdbCommand("pull /system/framework/framework-res.apk """ & tempDir & "framework-res.apk""")
+            Dim pullFrameworkRes As AdbCommand = Adb.FormAdbCommand("pull /system/framework/framework-res.apk """ & tempDir & "framework-res.apk""")
             UpdateStatus("Copying 'framework-res.apk' to computer...")
-            Adb.ExecuteAdbCommandNoReturn(adbCmd)
+            Adb.ExecuteAdbCommandNoReturn(pullFrameworkRes)
 
             ' Now let's try to install the frameworks with apktool
             UpdateStatus("Installing dependency...")
-            Dim ifp As New Process
-            With ifp.StartInfo
+            Dim installFrameworkRes As New Process
+            With installFrameworkRes.StartInfo
                 .FileName = "java"
                 ' apktool's if command installs the pulled apk as a framework for later decoding.
                 .Arguments = "-jar """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\apktool.jar"" if """ & tempDir & "framework-res.apk"""
@@ -112,8 +111,8 @@ Partial Public Class Toolbox
                 .RedirectStandardOutput = True
                 .UseShellExecute = False
             End With
-            ifp.Start()
-            ifp.WaitForExit()
+            installFrameworkRes.Start()
+            installFrameworkRes.WaitForExit()
 
             ' We're done with the framework-res.apk, let us do the same with the com.htc.resources.apk if the user wants to...
 
@@ -125,22 +124,22 @@ Partial Public Class Toolbox
             Select Case device.BuildProp.GetProp("ro.product.manufacturer")
                 Case "htc"
                     If MessageBox.Show("Does your HTC device run on a Sense-based ROM?", "Android Ultimate Toolbox Pro", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.Yes Then
-                        Dim adbCmd1 As AdbCommand = Adb.FormAdbCommand("pull /system/framework/com.htc.resources.apk """ & tempDir & "com.htc.resources.apk""")
+                        Dim pullHtcResources As AdbCommand = Adb.FormAdbCommand("pull /system/framework/com.htc.resources.apk """ & tempDir & "com.htc.resources.apk""")
                         UpdateStatus("Copying 'com.htc.resources.apk' to computer...")
-                        Adb.ExecuteAdbCommandNoReturn(adbCmd1)
+                        Adb.ExecuteAdbCommandNoReturn(pullHtcResources)
 
                         ' Now let's try to install the frameworks with apktool
                         UpdateStatus("Installing dependency...")
-                        Dim ifp1 As New Process
-                        With ifp1.StartInfo
+                        Dim installHtcResources As New Process
+                        With installHtcResources.StartInfo
                             .FileName = "java"
                             .Arguments = "-jar """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\apktool.jar"" if """ & tempDir & "com.htc.resources.apk"""
                             .CreateNoWindow = True
                             .RedirectStandardOutput = True
                             .UseShellExecute = False
                         End With
-                        ifp1.Start()
-                        ifp1.WaitForExit()
+                        installHtcResources.Start()
+                        installHtcResources.WaitForExit()
                     End If
                 Case Else
 
@@ -150,7 +149,7 @@ Partial Public Class Toolbox
 
         ' Only reached when no early exit happened, so aborting or lacking a device leaves the "do
         ' not ask" choice unsaved; answering No still saves it.
-        My.Settings.AskForFrameworkDependencies = Not d2.DoNotAsk
+        My.Settings.AskForFrameworkDependencies = Not askDialog.DoNotAsk
         My.Settings.Save()
 
     End Sub
@@ -158,13 +157,13 @@ Partial Public Class Toolbox
 
 #Region "Deodexing"
     Private Sub btnDeodexAPK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnDeodexAPK.Click
-        Dim dm As New TwoOptionDialog
-        With dm
+        Dim sourceDialog As New TwoOptionDialog
+        With sourceDialog
             .Description = "Deodex APKs from:"
             .Option1 = "Computer"
             .Option2 = "Device"
         End With
-        Select Case dm.ShowDialog(Me)
+        Select Case sourceDialog.ShowDialog(Me)
             Case Windows.Forms.DialogResult.Yes ' Deodex from Computer - can be APKs or Jars
                 Dim select_odexedFilesLocation As New FolderBrowserDialog
                 With select_odexedFilesLocation
@@ -193,13 +192,13 @@ Partial Public Class Toolbox
                 End If
 
             Case Windows.Forms.DialogResult.No ' Deodex from Device - can be APKs or Jars
-                Dim dc As New DexConfigurator
-                With dc
+                Dim dexConfig As New DexConfigurator
+                With dexConfig
                     .ConfiguratorMode = DexConfigurator.Mode.Deodex
                 End With
-                If dc.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
-                    deodexSystemApp = dc.chbSystemApp.Checked
-                    deodexSystemFramework = dc.chbSystemFramework.Checked
+                If dexConfig.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+                    deodexSystemApp = dexConfig.chbSystemApp.Checked
+                    deodexSystemFramework = dexConfig.chbSystemFramework.Checked
                     Dim select_deodexedFilesLocation As New FolderBrowserDialog
                     With select_deodexedFilesLocation
                         .Description = "Select where the deodexed APKs or Jars should be saved"
@@ -233,15 +232,15 @@ Partial Public Class Toolbox
 
         Dim APILevel As Integer = 0
 
-        For Each ap As String In FileSystem.GetFiles(odexedFilesLocation, FileIO.SearchOption.SearchTopLevelOnly, "*.apk")
+        For Each apk As String In FileSystem.GetFiles(odexedFilesLocation, FileIO.SearchOption.SearchTopLevelOnly, "*.apk")
             ' Swaps the last three characters, so "Settings.apk" pairs with "Settings.odex" in the
             ' same folder.
-            Dim o As String = ap.Remove(ap.Length - 3, 3) & "odex"
-            Dim apkInfo As New FileInfo(ap)
+            Dim odex As String = apk.Remove(apk.Length - 3, 3) & "odex"
+            Dim apkInfo As New FileInfo(apk)
 
-            If FileSystem.FileExists(o) = False Then
+            If FileSystem.FileExists(odex) = False Then
                 If FileSystem.FileExists(deodexedFilesLocation & "\" & apkInfo.Name) Then FileSystem.DeleteFile(deodexedFilesLocation & "\" & apkInfo.Name)
-                FileSystem.CopyFile(ap, deodexedFilesLocation & "\" & apkInfo.Name, True)
+                FileSystem.CopyFile(apk, deodexedFilesLocation & "\" & apkInfo.Name, True)
                 Continue For
             End If
 
@@ -251,61 +250,61 @@ Partial Public Class Toolbox
             ' A saved framework folder that no longer exists is cleared, so baksmali then runs
             ' without -d. The cleared value is not saved here.
             If Not FileSystem.DirectoryExists(My.Settings.FrameworkLocation) Then My.Settings.FrameworkLocation = ""
-            Dim frml As String
+            Dim frameworkArgument As String
             If My.Settings.FrameworkLocation = "" Then
-                frml = ""
+                frameworkArgument = ""
             Else
-                frml = " -d """ & My.Settings.FrameworkLocation & """"
+                frameworkArgument = " -d """ & My.Settings.FrameworkLocation & """"
             End If
 
             ' The API level is read once, from the first APK that has an odex, and reused for
             ' every later APK in this call.
             If APILevel = 0 Then
-                Dim bpp As New Process
-                With bpp.StartInfo
+                Dim aapt As New Process
+                With aapt.StartInfo
                     .FileName = binPath & "aapt.exe"
-                    .Arguments = "dump badging """ & ap & """"
+                    .Arguments = "dump badging """ & apk & """"
                     .UseShellExecute = False
                     .RedirectStandardOutput = True
                     .CreateNoWindow = False
                 End With
                 UpdateStatus("Getting API level...")
-                bpp.Start()
+                aapt.Start()
                 ' The TextBox only serves to split aapt's output into lines. The output is read
                 ' before the wait, as aapt stalls once the pipe is full.
-                Dim tb As New TextBox
-                tb.Multiline = True
-                tb.Text = bpp.StandardOutput.ReadToEnd
-                bpp.WaitForExit()
+                Dim badging As New TextBox
+                badging.Multiline = True
+                badging.Text = aapt.StandardOutput.ReadToEnd
+                aapt.WaitForExit()
                 ' An APK that declares no minimum SDK has API level 1, as Android takes it.
-                Dim s As String = "sdkVersion:'1'"
+                Dim sdkLine As String = "sdkVersion:'1'"
                 ' If several lines start with sdkVersion, the last one wins.
-                For Each line As String In tb.Lines
-                    If line.StartsWith("sdkVersion") Then s = line
+                For Each line As String In badging.Lines
+                    If line.StartsWith("sdkVersion") Then sdkLine = line
                 Next
 
                 ' The badging line looks like sdkVersion:'10'; splitting on the colon and trimming
                 ' the quotes gives 10.
-                Dim t() As String = s.Split(":")
-                APILevel = CInt(t(1).Trim("'"))
+                Dim sdkParts() As String = sdkLine.Split(":")
+                APILevel = CInt(sdkParts(1).Trim("'"))
             End If
 
-            Dim p As New Process
-            With p.StartInfo
+            Dim baksmali As New Process
+            With baksmali.StartInfo
                 .FileName = "java"
                 ' -a takes the API level found above; -d is added only when a framework folder is
                 ' set.
-                .Arguments = "-jar """ & binPath & "baksmali.jar"" x -a " & APILevel & frml & " -o """ & tempLocation & """ """ & o & """"
+                .Arguments = "-jar """ & binPath & "baksmali.jar"" x -a " & APILevel & frameworkArgument & " -o """ & tempLocation & """ """ & odex & """"
                 .UseShellExecute = False
                 .CreateNoWindow = True
             End With
             UpdateStatus("Deodexing '" & apkInfo.Name & "'...")
-            p.Start()
-            p.WaitForExit()
+            baksmali.Start()
+            baksmali.WaitForExit()
 
-            Dim p1 As New Process
+            Dim smali As New Process
 
-            With p1.StartInfo
+            With smali.StartInfo
                 .FileName = "java"
                 ' smali writes every file's output to the same classes.dex under tempPath, so that
                 ' file is deleted after each archive is saved; otherwise a run that produced
@@ -315,13 +314,13 @@ Partial Public Class Toolbox
                 .CreateNoWindow = True
             End With
 
-            p1.Start()
-            p1.WaitForExit()
+            smali.Start()
+            smali.WaitForExit()
 
             UpdateStatus("Saving deodexed '" & apkInfo.Name & "'...")
             ' The result is saved under the output folder; the source file keeps its original
             ' contents.
-            Using zipper As New Ionic.Zip.ZipFile(ap)
+            Using zipper As New Ionic.Zip.ZipFile(apk)
                 ' If smali produced no classes.dex, the APK is saved as it was, without one.
                 If FileSystem.FileExists(tempPath & "classes.dex") Then zipper.AddFile(tempPath & "classes.dex", "\")
                 zipper.Save(deodexedFilesLocation & "\" & apkInfo.Name)
@@ -354,52 +353,52 @@ Partial Public Class Toolbox
         End Try
         FileSystem.CreateDirectory(tempPath)
 
-        For Each jp As String In FileSystem.GetFiles(odexedFilesLocation, FileIO.SearchOption.SearchTopLevelOnly, "*.jar")
-            Dim o As String = jp.Remove(jp.Length - 3, 3) & "odex"
-            Dim jarInfo As New FileInfo(jp)
-            If FileSystem.FileExists(o) = False Then
+        For Each jar As String In FileSystem.GetFiles(odexedFilesLocation, FileIO.SearchOption.SearchTopLevelOnly, "*.jar")
+            Dim odex As String = jar.Remove(jar.Length - 3, 3) & "odex"
+            Dim jarInfo As New FileInfo(jar)
+            If FileSystem.FileExists(odex) = False Then
                 ' A file of the same name already in the output folder is overwritten, as in
                 ' DeodexAPKs.
-                FileSystem.CopyFile(jp, deodexedFilesLocation & "\" & jarInfo.Name, True)
+                FileSystem.CopyFile(jar, deodexedFilesLocation & "\" & jarInfo.Name, True)
                 Continue For
             End If
 
             Dim tempLocation As String = tempPath & jarInfo.Name.Remove(jarInfo.Name.Length - 4, 4)
 
             If Not FileSystem.DirectoryExists(My.Settings.FrameworkLocation) Then My.Settings.FrameworkLocation = ""
-            Dim frml As String
+            Dim frameworkArgument As String
             If My.Settings.FrameworkLocation = "" Then
-                frml = ""
+                frameworkArgument = ""
             Else
-                frml = " -d """ & My.Settings.FrameworkLocation & """"
+                frameworkArgument = " -d """ & My.Settings.FrameworkLocation & """"
             End If
 
-            Dim p As New Process
-            With p.StartInfo
+            Dim baksmali As New Process
+            With baksmali.StartInfo
                 .FileName = "java"
                 ' Unlike the APK pass, no -a API level is passed for jars.
-                .Arguments = "-jar """ & binPath & "baksmali.jar"" x" & frml & " -o """ & tempLocation & """ """ & o & """"
+                .Arguments = "-jar """ & binPath & "baksmali.jar"" x" & frameworkArgument & " -o """ & tempLocation & """ """ & odex & """"
                 .UseShellExecute = False
                 .CreateNoWindow = True
             End With
             UpdateStatus("Deodexing '" & jarInfo.Name & "'...")
-            p.Start()
-            p.WaitForExit()
+            baksmali.Start()
+            baksmali.WaitForExit()
 
-            Dim p1 As New Process
+            Dim smali As New Process
 
-            With p1.StartInfo
+            With smali.StartInfo
                 .FileName = "java"
                 .Arguments = "-jar """ & binPath & "smali.jar"" a -o """ & tempPath & "classes.dex"" """ & tempLocation & """"
                 .UseShellExecute = False
                 .CreateNoWindow = True
             End With
 
-            p1.Start()
-            p1.WaitForExit()
+            smali.Start()
+            smali.WaitForExit()
 
             UpdateStatus("Saving deodexed '" & jarInfo.Name & "'...")
-            Using zipper As New Ionic.Zip.ZipFile(jp)
+            Using zipper As New Ionic.Zip.ZipFile(jar)
                 ' Added without an existence check, so if smali produced no classes.dex this
                 ' raises.
                 zipper.AddFile(tempPath & "classes.dex", "\")
@@ -410,9 +409,9 @@ Partial Public Class Toolbox
 
         ' This runs after DeodexAPKs in computer mode and shares its output folder, so APKs
         ' already written there are kept and only APKs missing from it are copied over unchanged.
-        For Each pk As String In FileSystem.GetFiles(odexedFilesLocation, FileIO.SearchOption.SearchTopLevelOnly, "*.apk")
-            If FileSystem.FileExists(deodexedFilesLocation & "\" & New System.IO.FileInfo(pk).Name) = False Then
-                FileSystem.CopyFile(pk, deodexedFilesLocation & "\" & New System.IO.FileInfo(pk).Name)
+        For Each apk As String In FileSystem.GetFiles(odexedFilesLocation, FileIO.SearchOption.SearchTopLevelOnly, "*.apk")
+            If FileSystem.FileExists(deodexedFilesLocation & "\" & New System.IO.FileInfo(apk).Name) = False Then
+                FileSystem.CopyFile(apk, deodexedFilesLocation & "\" & New System.IO.FileInfo(apk).Name)
             End If
         Next
 
@@ -465,7 +464,7 @@ Partial Public Class Toolbox
                 device = android.GetConnectedDevice(strAndroidSerial)
 
                 ' We have a device, but is it booted into Android or in Recovery mode?
-                If device.State <> DeviceState.Online And device.State <> DeviceState.Recovery Then
+                If device.State <> DeviceState.ONLINE And device.State <> DeviceState.RECOVERY Then
                     MessageBox.Show("Your device must be booted into Android OS or in recovery mode before deodexing APKs.", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                     RaiseEvent DeodexFinished(False, DeodexMode.Device)
                     Exit Sub
@@ -493,13 +492,13 @@ Partial Public Class Toolbox
 
                 If deodexSystemApp = True Then
 
-                    Dim adbCmd As AdbCommand = Adb.FormAdbCommand("pull /system/app """ & tempDir & "device\systemapp""")
+                    Dim pullSystemApps As AdbCommand = Adb.FormAdbCommand("pull /system/app """ & tempDir & "device\systemapp""")
 
                     If Directory.Exists(tempDir & "device\systemapp") Then Directory.Delete(tempDir & "device\systemapp")
                     Directory.CreateDirectory(tempDir & "device\systemapp")
 
                     UpdateStatus("Copying system apps to computer...")
-                    Adb.ExecuteAdbCommandNoReturn(adbCmd)
+                    Adb.ExecuteAdbCommandNoReturn(pullSystemApps)
 
                     ' DeodexAPKs and DeodexJars read their source folder from this field, so it is
                     ' set before each call.
@@ -515,13 +514,13 @@ Partial Public Class Toolbox
                 End If
 
                 If deodexSystemFramework = True Then
-                    Dim adbCmd As AdbCommand = Adb.FormAdbCommand("pull /system/framework """ & tempDir & "device\systemframework""")
+                    Dim pullSystemFramework As AdbCommand = Adb.FormAdbCommand("pull /system/framework """ & tempDir & "device\systemframework""")
 
                     If FileSystem.DirectoryExists(tempDir & "device\systemframework") Then Directory.Delete(tempDir & "device\systemframework")
                     FileSystem.CreateDirectory(tempDir & "device\systemframework")
 
                     UpdateStatus("Copying system framework to computer...")
-                    Adb.ExecuteAdbCommandNoReturn(adbCmd)
+                    Adb.ExecuteAdbCommandNoReturn(pullSystemFramework)
 
                     odexedFilesLocation = tempDir & "\device\systemframework"
 
