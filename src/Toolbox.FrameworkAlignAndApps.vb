@@ -28,8 +28,8 @@ Partial Public Class Toolbox
                             ' Installing waits for the device and runs several adb commands, so it
                             ' runs on its own thread to keep the dialog responsive; StatusForm
                             ' stays open until DeodexedFilesInstalled closes it.
-                            Dim t1 As New Threading.Thread(AddressOf InstallDeodexedFiles)
-                            t1.Start()
+                            Dim installThread As New Threading.Thread(AddressOf InstallDeodexedFiles)
+                            installThread.Start()
                         Else
                             StatusForm.Close()
                         End If
@@ -108,18 +108,18 @@ Partial Public Class Toolbox
             Adb.ExecuteAdbCommandNoReturn(SetPermsSystemApps)
         End If
         If deodexSystemFramework Then
-            Dim RemoveSystemAppFolder As AdbCommand = Adb.FormAdbCommand("shell ""rm /system/framework/*""")
+            Dim RemoveSystemFrameworkFolder As AdbCommand = Adb.FormAdbCommand("shell ""rm /system/framework/*""")
             Dim CopySystemFramework As AdbCommand = Adb.FormAdbCommand("push """ & deodexedFilesLocation & "\systemframework"" /system/framework")
             UpdateStatus("Removing old framework files...")
-            Adb.ExecuteAdbCommandNoReturn(RemoveSystemAppFolder)
+            Adb.ExecuteAdbCommandNoReturn(RemoveSystemFrameworkFolder)
             UpdateStatus("Copying deodexed system framework to device...")
             Adb.ExecuteAdbCommandNoReturn(CopySystemFramework)
-            Dim SetPermsSystemApps As AdbCommand = Adb.FormAdbCommand("shell ""chmod 644 /system/framework/*""")
+            Dim SetPermsSystemFramework As AdbCommand = Adb.FormAdbCommand("shell ""chmod 644 /system/framework/*""")
             ' Runs after the 644 pass, so am.jar ends at 777; swapping the two calls would leave
             ' it at 644.
             Dim SetPermsAM As AdbCommand = Adb.FormAdbCommand("shell ""chmod 777 /system/framework/am.jar""")
             UpdateStatus("Setting permissions...")
-            Adb.ExecuteAdbCommandNoReturn(SetPermsSystemApps)
+            Adb.ExecuteAdbCommandNoReturn(SetPermsSystemFramework)
             Adb.ExecuteAdbCommandNoReturn(SetPermsAM)
         End If
         ' Clearing the cache makes the device rebuild it from the new system files on next boot.
@@ -257,8 +257,8 @@ Partial Public Class Toolbox
             AlignAgent = 1
             ' The thread is started before ShowDialog because ShowDialog blocks until the
             ' completion handler closes the form.
-            Dim t15 As New Threading.Thread(AddressOf ZipAlignAPKs)
-            t15.Start(apkDialog.FileNames)
+            Dim alignThread As New Threading.Thread(AddressOf ZipAlignAPKs)
+            alignThread.Start(apkDialog.FileNames)
             StatusForm.Text = "Zip-aligning APKs..."
             StatusForm.ShowDialog(Me)
         End If
@@ -425,8 +425,8 @@ Partial Public Class Toolbox
         Dim AppBackup As New AppBackupConfigurator
         Dim command As String
         ' -3 lists only third-party packages; the raw output becomes the dialog's item list.
-        Dim ab1 As AdbCommand = Adb.FormAdbCommand("shell ""pm list packages -3""")
-        AppBackup.Items = Adb.ExecuteAdbCommand(ab1)
+        Dim listPackages As AdbCommand = Adb.FormAdbCommand("shell ""pm list packages -3""")
+        AppBackup.Items = Adb.ExecuteAdbCommand(listPackages)
         If AppBackup.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
             ' Example result: backup -all -nosystem -f "C:\b.ab" -noapk -noshared, or with
             ' selected apps: backup -f "C:\b.ab" -apk -shared com.a com.b
