@@ -31,7 +31,7 @@ Partial Public Class Toolbox
             reader.Dispose()
             reader.Close()
 
-            Dim lines As String() = txtBuildProp.Lines.ToArray
+            Dim lines As String() = txtBuildProp.Lines
             txtBuildProp.Clear()
             For Each line As String In lines
                 ' Every line that sets the key is replaced; a longer key that shares the prefix is
@@ -342,7 +342,7 @@ Partial Public Class Toolbox
     End Sub
 
 
-    Private Sub cmsMeunu_Closed(sender As Object, e As ToolStripDropDownClosedEventArgs) Handles cmsMenu.Closed
+    Private Sub cmsMenu_Closed(sender As Object, e As ToolStripDropDownClosedEventArgs) Handles cmsMenu.Closed
         ' Resets the arrow however the menu closed, whether by choice, Escape or a click
         ' elsewhere.
         picMenu.Image = My.Resources.arrow_down_48
@@ -451,14 +451,14 @@ WatchTheVideoReviewToolStripMenuItem.Click
 
     'UNPACK AND REPACK APK STUFF
     Private Sub btnUnpackAPK_Click(sender As Object, e As EventArgs) Handles btnUnpackAPK.Click
-        Dim upackmanager As New UnpackRepackManager
-        upackmanager.ManagerType = "unpack"
-        If upackmanager.ShowDialog(Me) = DialogResult.OK Then
+        Dim unpackManager As New UnpackRepackManager
+        unpackManager.ManagerType = "unpack"
+        If unpackManager.ShowDialog(Me) = DialogResult.OK Then
             'Unpack
             Dim thd As New Thread(AddressOf UnpackAPK)
             ' Started before ShowDialog, because ShowDialog blocks until the worker's completion
             ' handler closes the status form.
-            thd.Start(upackmanager.lvwAPKs)
+            thd.Start(unpackManager.lvwAPKs)
 
             StatusForm.Text = "Unpacking APKs"
             StatusForm.ShowDialog(Me)
@@ -557,14 +557,14 @@ WatchTheVideoReviewToolStripMenuItem.Click
     End Sub
 
     Private Sub btnRepackAPK_Click(sender As Object, e As EventArgs) Handles btnRepackAPK.Click
-        Dim upackmanager As New UnpackRepackManager
-        upackmanager.ManagerType = "repack"
-        If upackmanager.ShowDialog(Me) = DialogResult.OK Then
+        Dim repackManager As New UnpackRepackManager
+        repackManager.ManagerType = "repack"
+        If repackManager.ShowDialog(Me) = DialogResult.OK Then
             ' repack
             Dim thd As New Thread(AddressOf RepackAPK)
             ' Same order as unpack: the worker starts first, then the modal status form waits for
             ' APKRepacked.
-            thd.Start(upackmanager.lvwAPKs)
+            thd.Start(repackManager.lvwAPKs)
 
             StatusForm.Text = "Repacking APKs"
             StatusForm.ShowDialog(Me)
@@ -583,22 +583,20 @@ WatchTheVideoReviewToolStripMenuItem.Click
 
         For Each item As ListViewItem In lvwAPKList.Items
             'Let's repack the APK!
-            Dim dir As String = item.SubItems(1).Text
-            Dim destAPK As String = item.Text
+            Dim builtAPK As String = item.SubItems(1).Text
+            Dim unpackedDir As String = item.Text
 
-            UpdateStatus("Repacking '" & New FileInfo(dir).Name & "'...")
+            UpdateStatus("Repacking '" & New FileInfo(builtAPK).Name & "'...")
 
             Dim repackApk As New Process
             With repackApk.StartInfo
                 .RedirectStandardOutput = True
                 .UseShellExecute = False
                 .FileName = "java"
-                ' "dir" is the file signed and installed below, so it is the build output here,
-                ' and item.Text is the input.
                 .Arguments = "-jar """ & AppDataPath & "\Android Ultimate Toolbox Pro\binaries\apktool.jar"" " &
                     "b -a """ & AppDataPath & _
                             "\Android Ultimate Toolbox Pro\binaries\aapt.exe"" """ & _
-                            destAPK & """ -o """ & dir & """"
+                            unpackedDir & """ -o """ & builtAPK & """"
                 .CreateNoWindow = True
             End With
 
@@ -611,8 +609,8 @@ WatchTheVideoReviewToolStripMenuItem.Click
             'Let's sign the APK if the user decided to.
             ' The signed copy is the one installed below, since the unsigned one may be deleted.
             If My.Settings.SignAfterRepack Then
-                SignAPK({dir})
-                dir = dir.Remove(dir.Length - 4, 4) & "_signed.apk"
+                SignAPK({builtAPK})
+                builtAPK = builtAPK.Remove(builtAPK.Length - 4, 4) & "_signed.apk"
             End If
 
             ' The subitem text is converted to Boolean here, so it must read "True" or "False" in
@@ -632,22 +630,22 @@ WatchTheVideoReviewToolStripMenuItem.Click
                     Continue For
                 End If
 
-                Dim pushToSystem As AdbCommand
-                Dim pushReadWriteCommand As AdbCommand
+                Dim installCommand As AdbCommand
+                Dim remountCommand As AdbCommand
 
                 ' System apps are copied into /system/app after a remount. Others go through adb
                 ' install as user apps.
                 If item.Tag = "system" Then
-                    pushToSystem = Adb.FormAdbCommand("push """ & dir & """ /system/app/")
-                    pushReadWriteCommand = Adb.FormAdbCommand("remount")
+                    installCommand = Adb.FormAdbCommand("push """ & builtAPK & """ /system/app/")
+                    remountCommand = Adb.FormAdbCommand("remount")
                     UpdateStatus("Mounting system as Read-Write...")
-                    UpdateTextBox(Adb.ExecuteAdbCommand(pushReadWriteCommand))
-                    UpdateStatus("Installing '" & New FileInfo(dir).Name & "' to the device...")
-                    UpdateTextBox(Adb.ExecuteAdbCommand(pushToSystem))
+                    UpdateTextBox(Adb.ExecuteAdbCommand(remountCommand))
+                    UpdateStatus("Installing '" & New FileInfo(builtAPK).Name & "' to the device...")
+                    UpdateTextBox(Adb.ExecuteAdbCommand(installCommand))
                 Else
-                    pushToSystem = Adb.FormAdbCommand("install """ & dir & """")
-                    UpdateStatus("Installing '" & New FileInfo(dir).Name & "' to the device...")
-                    UpdateTextBox(Adb.ExecuteAdbCommand(pushToSystem))
+                    installCommand = Adb.FormAdbCommand("install """ & builtAPK & """")
+                    UpdateStatus("Installing '" & New FileInfo(builtAPK).Name & "' to the device...")
+                    UpdateTextBox(Adb.ExecuteAdbCommand(installCommand))
                 End If
             End If
         Next
