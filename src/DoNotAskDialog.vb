@@ -61,7 +61,7 @@ Public Class DoNotAskDialog
         End Get
         Set(ByVal value As Bitmap)
             ' Stores a copy, so the caller keeps ownership of the bitmap it passed, and shows it.
-            diagicon = New Bitmap(CType(value, Image))
+            diagicon = New Bitmap(value)
             picIcon.Image = diagicon
         End Set
     End Property

@@ -104,9 +104,9 @@ Public Class LoggerForm
             Else
                 ' The redirect sits inside the quoted shell command, so it runs on the device and
                 ' the file is written there.
-                Dim savelogcat As AdbCommand = Adb.FormAdbCommand("shell ""dmesg > /sdcard/dmesg.txt""")
+                Dim savedmesg As AdbCommand = Adb.FormAdbCommand("shell ""dmesg > /sdcard/dmesg.txt""")
                 Dim pull As AdbCommand = Adb.FormAdbCommand("pull /sdcard/dmesg.txt """ & DmesgPath & """")
-                Adb.ExecuteAdbCommand(savelogcat)
+                Adb.ExecuteAdbCommand(savedmesg)
                 Adb.ExecuteAdbCommand(pull)
                 Dim Log As String = FileIO.FileSystem.ReadAllText(DmesgPath)
                 RaiseEvent DmesgUpdated(Log)

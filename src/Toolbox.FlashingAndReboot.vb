@@ -1,6 +1,5 @@
 Option Strict Off
 Imports System.Threading
-Imports System.Reflection
 Imports RegawMOD.Android
 
 Partial Public Class Toolbox

@@ -1,5 +1,3 @@
-Imports MRG.Controls.UI
-
 Partial Public Class Toolbox
     Inherits System.Windows.Forms.Form
 

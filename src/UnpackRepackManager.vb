@@ -101,11 +101,11 @@ Public Class UnpackRepackManager
                     Next
                 End If
             Case DialogResult.No
-                If toolbox.android.ConnectedDevices.Count = 0 Then
+                If Toolbox.android.ConnectedDevices.Count = 0 Then
                     MessageBox.Show("Please connect a device first.", "Android Ultimate Toolbox Pro", MessageBoxButtons.OK, MessageBoxIcon.Warning, MessageBoxDefaultButton.Button1)
                 Else
                     'Define the device in the toolbox object
-                    With toolbox
+                    With Toolbox
                         ' Only the first connected device is used, even when several are attached.
                         .strAndroidSerial = .android.ConnectedDevices(0)
                         .device = .android.GetConnectedDevice(.strAndroidSerial)
